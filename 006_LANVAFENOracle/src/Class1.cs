@@ -1,0 +1,9 @@
+namespace LANVAFENOracle
+{
+	public class Class1
+	{
+		public Class1()
+		{
+		}
+	}
+}

@@ -1,0 +1,41 @@
+using System.Text.RegularExpressions;
+
+namespace LANVAFENOracle.Patterns
+{
+	public class MultiRowPattern : IHTMPattern
+	{
+		/// <summary>
+		/// Each match is one line without its newline. A "\r" before the newline stays in the
+		/// match.
+		/// </summary>
+		private static Regex re=new Regex(@"[^\n]+",RegexOptions.IgnoreCase|RegexOptions.Multiline|RegexOptions.Compiled);
+
+		public string Search(string txt)
+		{
+			return re.Match(txt).Value;
+		}
+
+		public string[] Scan(string txt)
+		{
+			CaptureCollection cc= re.Match(txt).Captures;
+			string[] ris= new string[cc.Count];
+			for(int t=0; t<cc.Count;t++)
+			{
+				ris[t]=cc[t].Value;
+			}
+			return ris;
+		}
+
+		public int Count(string txt)
+		{
+			// This is the length of the first line, not the number of lines.
+			return re.Match(txt).Length;
+		}
+
+		public bool Contains(string txt)
+		{
+			return re.Match(txt).Success;
+		}
+
+	}
+}
