@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' Every member works on one shared XML document, loaded in the shared constructor. Each entry is a
 ''' Settings element under the root holding a Setting/Value pair, or one named child for table rows.
 ''' </summary>
-Public Class AppSettings : Inherits MiveLio
+Public Class AppSettings : Inherits LANVAFENClassBase
 
 #Region " Constants "
 

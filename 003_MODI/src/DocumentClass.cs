@@ -49,5 +49,7 @@ namespace MODI
 		[MethodImpl(MethodImplOptions.InternalCall)]
 		[DispId(11)]
 		public virtual extern void PrintOut([In][Optional][DefaultParameterValue(0)] int From, [In][Optional][DefaultParameterValue(-1)] int To, [In][Optional][DefaultParameterValue(1)] int Copies, [In][Optional][MarshalAs(UnmanagedType.BStr)][DefaultParameterValue("")] string PrinterName, [In][Optional][MarshalAs(UnmanagedType.BStr)][DefaultParameterValue("")] string PrintToFileName, [In][Optional][DefaultParameterValue(true)] bool PrintAnnotation, [In][Optional][DefaultParameterValue(MiPRINT_FITMODES.miPRINT_PAGE)] MiPRINT_FITMODES FitMode);
+
+		public virtual extern event _IDocumentEvents_OnOCRProgressEventHandler OnOCRProgress;
 	}
 }

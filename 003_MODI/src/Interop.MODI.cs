@@ -272,6 +272,13 @@ namespace MODI
         public virtual extern void SelectAll([In] int nPage);
         [DispId(13), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void MoveSelectionToView([MarshalAs(UnmanagedType.IDispatch)] object pdispSelection);
+        public virtual extern event _IMiDocViewEvents_FitmodeChangedEventHandler FitmodeChanged;
+        public virtual extern event _IMiDocViewEvents_ScaleChangedEventHandler ScaleChanged;
+        public virtual extern event _IMiDocViewEvents_SelectionChangedEventHandler SelectionChanged;
+        public virtual extern event _IMiDocViewEvents_PageChangedEventHandler PageChanged;
+        public virtual extern event _IMiDocViewEvents_PageCountChangedEventHandler PageCountChanged;
+        public virtual extern event _IMiDocViewEvents_CurPageNumChangedEventHandler CurPageNumChanged;
+        public virtual extern event _IMiDocViewEvents_VisibleRectChangedEventHandler VisibleRectChanged;
     }
 
     /// <summary>

@@ -94,7 +94,7 @@ namespace GrabberInterfaces
                             case ScriptletDependencies.MODI:
                                 try
                                 {
-                                    Image imageSource = new System.Drawing.Bitmap(PublicLibrary.AppFolder() + "Other\\OCRSampleSource.bmp");
+                                    Image imageSource = new System.Drawing.Bitmap(AppFolder() + "Other\\OCRSampleSource.bmp");
                                     ParseImage(imageSource,MiLANGUAGES.miLANG_ENGLISH, true);
                                 }
                                 catch (COMException)
