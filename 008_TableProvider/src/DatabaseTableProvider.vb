@@ -282,9 +282,9 @@ Public Class DatabaseTableProvider
 
     Private cacheCleaningThread As Thread
 
-    Event SortChanged(ByVal idTable As String) Implements ITableProvider.SortChanged
+    Event SortChanged() Implements ITableProvider.SortChanged
 
-    Event ColumnChanging(ByVal idTable As String) Implements ITableProvider.ColumnChanging
+    Event ColumnChanging(ByVal column As TableProviderPropertyDescriptor, ByVal row As ITableProviderItem, ByRef proposedValue As Object) Implements ITableProvider.ColumnChanging
 
     Private myConnection As DbConnection
     Private countCommand As DbCommand
@@ -309,7 +309,7 @@ Public Class DatabaseTableProvider
     Public ReadOnly Property Count() As Integer Implements System.Collections.ICollection.Count
         Get
             Monitor.Enter(adapter)
-            Dim total As Integer = DirectCast(db.ExecuteScalar(countCommand), Integer)
+            Dim total As Integer = CInt(db.ExecuteScalar(countCommand))
             Monitor.Exit(adapter)
             Return total
         End Get
@@ -568,7 +568,7 @@ Public Class DatabaseTableProvider
         Throw New System.NotImplementedException
     End Sub
 
-    Public Sub SetValue1(ByVal index As Integer, ByVal value As ITableProviderItem) Implements ITableProvider.SetValue1
+    Public Sub SetValue1(ByVal index As Integer, ByVal value As ITableProviderItem)
         Throw New System.NotImplementedException
     End Sub
 
@@ -601,7 +601,7 @@ Public Class DatabaseTableProvider
     ''' Gets or sets the time in seconds that every record will be cached
     ''' </summary>
     ''' -----------------------------------------------------------------------------
-    Public Property CacheExpirationTimeInSeconds() As Integer Implements ITableProvider.CacheExpirationTimeInSeconds
+    Public Property CacheExpirationTimeInSeconds() As Integer
         Get
             Return _cacheExpirationTimeInSeconds
         End Get
@@ -617,7 +617,7 @@ Public Class DatabaseTableProvider
     ''' Gets or sets the interaval time in milliseconds to execute a caché cleaning process
     ''' </summary>
     ''' -----------------------------------------------------------------------------
-    Public Property CacheRefreshIntervalInMiliSeconds() As Integer Implements ITableProvider.CacheRefreshIntervalInMiliSeconds
+    Public Property CacheRefreshIntervalInMiliSeconds() As Integer
         Get
             Return _cacheRefreshInterval
         End Get
@@ -633,7 +633,7 @@ Public Class DatabaseTableProvider
     ''' Gets or sets the number of records that will be get or sended to the DataBase every new request
     ''' </summary>
     ''' -----------------------------------------------------------------------------
-    Public Property CacheChangeSize() As Integer Implements ITableProvider.CacheChangeSize
+    Public Property CacheChangeSize() As Integer
         Get
             Return _cacheChangeSize
         End Get
@@ -653,7 +653,7 @@ Public Class DatabaseTableProvider
     ''' The number of max records
     ''' </value>
     ''' -----------------------------------------------------------------------------
-    Public Property CacheMaximumSize() As Integer Implements ITableProvider.CacheMaximumSize
+    Public Property CacheMaximumSize() As Integer
         Get
             Return _maxCacheSize
         End Get

@@ -139,7 +139,7 @@ Public Class DatasetTableProvider
     End Function
 
 
-    Public Function Add(ByRef value As DSTableProviderItem) As Integer Implements ITableProvider.Add
+    Public Function Add(ByRef value As DSTableProviderItem) As Integer
         Return Add(value.values, value.BaseRow)
     End Function
 
@@ -184,13 +184,13 @@ Public Class DatasetTableProvider
             End If
         Next
         If filter.Length > 0 Then filter = filter.Substring(4)
-        ' The count is taken from the table, not the view, so the view's RowFilter does not apply
-        ' here.
-        Return CInt(Me.primaryTable.Compute("count(1)", filter)) > 0
+        ' The rows are selected from the table, not the view, so the view's RowFilter does not
+        ' apply here.
+        Return Me.primaryTable.Select(filter).Length > 0
     End Function
 
 
-    Public Function Contains(ByVal value As DSTableProviderItem) As Boolean Implements ITableProvider.Contains
+    Public Function Contains(ByVal value As DSTableProviderItem) As Boolean
         Return Contains(value.values)
     End Function
 
@@ -223,7 +223,7 @@ Public Class DatasetTableProvider
         Return -1
     End Function
 
-    Public Function IndexOf(ByVal value As DSTableProviderItem) As Integer Implements ITableProvider.IndexOf
+    Public Function IndexOf(ByVal value As DSTableProviderItem) As Integer
         Return IndexOf(value.values)
     End Function
 
@@ -235,7 +235,7 @@ Public Class DatasetTableProvider
         Throw New System.NotImplementedException(NotImplementedMessage)
     End Sub
 
-    Public Sub Insert(ByVal index As Integer, ByVal value As DSTableProviderItem) Implements ITableProvider.Insert
+    Public Sub Insert(ByVal index As Integer, ByVal value As DSTableProviderItem)
         Throw New System.NotImplementedException(NotImplementedMessage)
     End Sub
 
@@ -245,7 +245,7 @@ Public Class DatasetTableProvider
 
     Public ReadOnly Property IsFixedSize() As Boolean Implements System.Collections.IList.IsFixedSize
         Get
-            Return Me.primaryView.AllowDelete & Me.primaryView.AllowNew
+            Return Not (Me.primaryView.AllowDelete AndAlso Me.primaryView.AllowNew)
         End Get
     End Property
 
@@ -393,7 +393,7 @@ Public Class DatasetTableProvider
 
 #End Region
 
-    Public Sub Dispose() Implements System.IDisposable.Dispose
+    Public Sub Dispose() Implements ITableProvider.Dispose
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanging
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanged
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanged
@@ -696,7 +696,7 @@ Public Class DatasetTableProvider
 
     Public Event ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Implements System.ComponentModel.IBindingList.ListChanged
 
-    Public Property FreezeRefreshEvents() As Boolean Implements ITableProvider.FreezeRefreshEvents
+    Public Property FreezeRefreshEvents() As Boolean
         Get
             Return Me._freezeRefreshEvents
         End Get

@@ -15,32 +15,25 @@ Public Interface ITableProvider
     Inherits IList, IBindingList, IComparer, ITypedList
 
     ''' <summary>
-    ''' Handlers receive the identifier of the table whose sort changed.
+    ''' Raised with no arguments when the sort expression changes.
     ''' </summary>
-    Delegate Sub SortChangedEventHandler(ByVal idTable As String)
+    Delegate Sub SortChangedEventHandler()
 
-    ''' <summary>
-    ''' Raised with the same table identifier that SortChangedEventHandler takes.
-    ''' </summary>
     Event SortChanged As SortChangedEventHandler
 
-    Delegate Sub ColumnChangingEventHandler(ByVal idTable As String)
+    ''' <summary>
+    ''' Handlers receive the column, the item whose value is about to change and the proposed
+    ''' value, which they may replace.
+    ''' </summary>
+    Delegate Sub ColumnChangingEventHandler(ByVal column As TableProviderPropertyDescriptor, ByVal row As ITableProviderItem, ByRef proposedValue As Object)
 
     ''' -----------------------------------------------------------------------------
     ''' Property	: ITableProvider.ColumnChangingEventHandler
     ''' <summary>
-    ''' Indicates that the schema of the table has changed
+    ''' Indicates that a value in a column of the table is about to change
     ''' </summary>
     ''' -----------------------------------------------------------------------------
     Event ColumnChanging As ColumnChangingEventHandler
-
-    ''' -----------------------------------------------------------------------------
-    ''' Function	: ITableProvider.SetValue1
-    ''' <summary>
-    ''' 'Set the values in a row
-    ''' </summary>
-    ''' -----------------------------------------------------------------------------
-    Sub SetValue1(ByVal index As Integer, ByVal value As ITableProviderItem)
 
     ''' <summary>
     ''' The database implementation forwards this member to SetValue1, so both names share one
@@ -60,42 +53,6 @@ Public Interface ITableProvider
     ''' -----------------------------------------------------------------------------
 
     Property Sort() As String
-
-    ''' -----------------------------------------------------------------------------
-    ''' Function	: ITableProvider.CacheExpirationTimeInSeconds
-    ''' <summary>
-    ''' Gets or sets the time in seconds that every record will be cached
-    ''' </summary>
-    ''' -----------------------------------------------------------------------------
-    Property CacheExpirationTimeInSeconds() As Integer
-
-    ''' -----------------------------------------------------------------------------
-    ''' Property	: ITableProvider.CacheRefreshIntervalInMiliSeconds
-    ''' <summary>
-    ''' Gets or sets the interaval time in milliseconds to execute a caché cleaning process
-    ''' </summary>
-    ''' -----------------------------------------------------------------------------
-    Property CacheRefreshIntervalInMiliSeconds() As Integer
-
-    ''' -----------------------------------------------------------------------------
-    ''' Property	: ITableProvider.CacheChangeSize
-    ''' <summary>
-    ''' Gets or sets the number of records that will be get or sended to the DataBase every new request
-    ''' </summary>
-    ''' -----------------------------------------------------------------------------
-    Property CacheChangeSize() As Integer
-
-    ''' -----------------------------------------------------------------------------
-    ''' Property	: ITableProvider.CacheMaximumSize
-    ''' <summary>
-    ''' Gets the number that indicates the maximum number of records allowed in cache before starting the cleaning process
-    ''' </summary>
-    ''' 
-    ''' <value>
-    ''' The number of max records
-    ''' </value>
-    ''' -----------------------------------------------------------------------------
-    Property CacheMaximumSize() As Integer
 
     ''' -----------------------------------------------------------------------------
     ''' Function	: ITableProvider.GetSchema

@@ -1,0 +1,92 @@
+Imports System.Data.Common
+Imports System.IO
+Imports System.Threading
+Imports Microsoft.Practices.EnterpriseLibrary.Data
+Imports TableProvider
+Imports Xunit
+
+''' <summary>
+''' J24: a DatabaseTableProvider over a SQLite table of 300 firms, each with a detail row in the
+''' related FirmDetail table.
+''' </summary>
+Public Class DatabaseTableProviderTests
+    Implements IDisposable
+
+    Private ReadOnly file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
+    Private ReadOnly provider As DatabaseTableProvider
+
+    Public Sub New()
+        Dim factory As DbProviderFactory = DbProviderFactories.GetFactory("Mono.Data.Sqlite")
+        Dim db As New Database("Data Source=" & file, factory)
+        Using connection As DbConnection = db.CreateConnection()
+            connection.Open()
+            Dim command As DbCommand = connection.CreateCommand()
+            command.CommandText = "CREATE TABLE Firm (Id INT PRIMARY KEY, Name TEXT); CREATE TABLE FirmDetail (Id INT PRIMARY KEY, Country TEXT)"
+            command.ExecuteNonQuery()
+            command.Transaction = connection.BeginTransaction()
+            command.CommandText = "INSERT INTO Firm VALUES (@id, @name); INSERT INTO FirmDetail VALUES (@id, @country)"
+            Dim id As DbParameter = command.CreateParameter() : id.ParameterName = "@id" : command.Parameters.Add(id)
+            Dim name As DbParameter = command.CreateParameter() : name.ParameterName = "@name" : command.Parameters.Add(name)
+            Dim country As DbParameter = command.CreateParameter() : country.ParameterName = "@country" : command.Parameters.Add(country)
+            For i As Integer = 0 To 299
+                id.Value = i
+                name.Value = "Firm " & i
+                country.Value = If(i Mod 2 = 0, "US", "FR")
+                command.ExecuteNonQuery()
+            Next
+            command.Transaction.Commit()
+        End Using
+        provider = New DatabaseTableProvider(db, "Firm", New String() {"Id"}, New TableProviderPropertyDescriptor() {
+            New TableProviderPropertyDescriptor("", 0, 0, "Id", GetType(Integer), True),
+            New TableProviderPropertyDescriptor("", 0, 1, "Name", GetType(String), True),
+            New TableProviderPropertyDescriptor("FirmDetail", 0, 2, "Country", GetType(String), True)})
+        provider.CacheChangeSize = 50
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        provider.Dispose()
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub RowsAndParentColumnsAreReadInCachedBlocks()
+        Assert.Equal(300, provider.Count)
+        Dim item As DBTableProviderItem = CType(provider.Item(251), DBTableProviderItem)
+        Assert.Equal(New Object() {251, "Firm 251", "FR"}, item.values)
+        ' Only the block around 251 was fetched.
+        Dim cached As DataTable = provider.cache.Tables("Firm")
+        Assert.Equal(50, cached.Rows.Count)
+        Assert.Equal(226, cached.Compute("min(I_N_D)", ""))
+        ' The parent row is cached too, and a row outside the block fetches another block.
+        Assert.Equal(1, provider.cache.Tables("FirmDetail").Rows.Count)
+        Assert.Equal("Firm 10", provider.GetItemProperties(Nothing)(1).GetValue(provider.Item(10)))
+        Assert.Equal(100, cached.Rows.Count)
+        Assert.False(provider.IsInPrimaryTable(2))
+    End Sub
+
+    <Fact>
+    Public Sub CacheCleaningTrimsTheOldestBlocks()
+        provider.CacheMaximumSize = 60
+        provider.CacheRefreshIntervalInMiliSeconds = 50
+        For Each index As Integer In New Integer() {25, 75, 125}
+            Dim value As Object = CType(provider.Item(index), DBTableProviderItem).values
+        Next
+        Dim cached As DataTable = provider.cache.Tables("Firm")
+        Dim deadline As Date = Now.AddSeconds(5)
+        While cached.Rows.Count > 60 AndAlso Now < deadline
+            Thread.Sleep(50)
+        End While
+        Assert.True(cached.Rows.Count <= 60)
+        ' Trimmed rows are fetched again when asked for.
+        Assert.Equal("Firm 0", CType(provider.Item(0), DBTableProviderItem)(1))
+    End Sub
+
+    <Fact>
+    Public Sub ListOperationsAreRefusedOrIgnored()
+        Assert.Null(provider.Item(-1))
+        Assert.Throws(Of InvalidOperationException)(Sub() provider.Sort = "Name")
+        Assert.Throws(Of InvalidOperationException)(Function() provider.Select("Id=1"))
+        Assert.Throws(Of NotImplementedException)(Sub() provider.AddSchemaItem("FirmDetail", 1, "Country", GetType(String)))
+    End Sub
+
+End Class
