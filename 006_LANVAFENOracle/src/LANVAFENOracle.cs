@@ -269,6 +269,14 @@ namespace LANVAFENOracle
 			}
 		}
 
+		/// <summary>
+		/// An HTML table has no related tables.
+		/// </summary>
+		public System.Data.DataRow GetParentRow(string TableName)
+		{
+			return null;
+		}
+
 		#endregion
 
 		StringCollection _pathCollection = null;
@@ -1229,6 +1237,14 @@ namespace LANVAFENOracle
 			{
 				// currenly nothing to do
 			}
+		}
+
+		/// <summary>
+		/// An HTML table has no related tables.
+		/// </summary>
+		public System.Data.DataRow GetParentRow(string TableName)
+		{
+			return null;
 		}
 
 		#endregion

@@ -1,0 +1,69 @@
+using System.ComponentModel;
+using System.Linq;
+using LANVAFENOracle.Patterns;
+using TableProvider;
+using Xunit;
+
+namespace LANVAFENOracle.Tests
+{
+    /// <summary>
+    /// J15: the oracle finds the listing's rows and hands them on as table providers.
+    /// </summary>
+    public class LANVAFENOracleTests
+    {
+        private readonly LANVAFENOracle oracle = new LANVAFENOracle(Listing.Page, "TABLE/TR/TD", cultures.english);
+
+        private static string[][] Rows(ITableProvider table)
+        {
+            PropertyDescriptorCollection columns = table.GetItemProperties(null);
+            return Enumerable.Range(0, table.Count).Select(i => columns.Cast<PropertyDescriptor>().Select(c => (string)c.GetValue(table[i])).ToArray()).ToArray();
+        }
+
+        [Fact]
+        public void TreeTableGivesOneRowPerFirm()
+        {
+            // The table fills enough of the page to be its information area. Its layer is
+            // predicted, and the firms are one layer up.
+            Assert.Equal("TABLE", oracle.InfoArea.childNodes[0].TagName);
+            Assert.Equal(1, oracle.InfoArea.childNodes.Count);
+            Assert.Equal(1, oracle.InfoArea.FindMostPossibleLayerIndex());
+            LANVAFENOracleTreeTable table = oracle.GetOracleTreeTable();
+            Assert.Equal(0, table.CurrentLayerIndex);
+            table.GoUp();
+            Assert.Equal(new[] { "Column:TD[0]", "Column:TD[1]", "Column:TD[2]", "Column:TD[3]" }, table.GetItemProperties(null).Cast<PropertyDescriptor>().Select(c => c.DisplayName));
+            string[][] rows = Rows(table);
+            Assert.Equal(4, rows.Length);
+            Assert.Equal(new[] { "Bolt & Sons", "40 Elm Street, Boston MA 02111", "(617) 555-0142", "office@bolt.example" }, rows[1]);
+        }
+
+        [Fact]
+        public void CollectablesAddTheTextAndAttributesOfTheirTags()
+        {
+            Collectables collectables = new Collectables();
+            collectables.Add(new Collectable("A", new[] { "href" }));
+            LANVAFENOracleTreeTable table = oracle.GetOracleTreeTable(collectables);
+            table.SetCurrentLayerIndex(1);
+            Assert.Equal(">TD[0]/A[0]:href", table.GetSchema().ToArray()[1].DisplayName);
+            Assert.Equal(new[] { "Pipe Masters", "http://pipe.example/", "7 Oak Avenue, Boston MA 02112", "(617) 555-0199", "mail@pipe.example" }, Rows(table)[2]);
+        }
+
+        [Fact]
+        public void LayerTableMovesBetweenLayers()
+        {
+            LANVAFENOracleTable table = oracle.GetOracleTable();
+            Assert.Equal(1, table.Count);
+            table.GoDown();
+            Assert.Equal(0, table.CurrentLayerIndex);
+            table.GoUp();
+            Assert.Equal(new[] { "Acme Plumbing 12 Main Street, Boston MA 02110 (617) 555-0100 info@acme.example" }, Rows(table)[0]);
+            table.GoUp();
+            table.GoUp();
+            Assert.Equal(2, table.CurrentLayerIndex);
+            // Each cell comes with the text its row holds between the cells.
+            Assert.Equal(16, table.Count);
+            Assert.Equal(new[] { "40 Elm Street, Boston MA 02111(617) 555-0142office@bolt.example", "(617) 555-0142" }, Rows(table)[6]);
+            Assert.True(table.IsInPrimaryTable(1));
+            Assert.Null(table[-1]);
+        }
+    }
+}
