@@ -10,6 +10,7 @@ using MODI;
 using System.Runtime.InteropServices;
 using System.Net;
 using System.Windows.Forms;
+using Image = System.Drawing.Image;
 
 
 namespace GrabberInterfaces
@@ -94,7 +95,7 @@ namespace GrabberInterfaces
                             case ScriptletDependencies.MODI:
                                 try
                                 {
-                                    Image imageSource = new System.Drawing.Bitmap(AppFolder() + "Other\\OCRSampleSource.bmp");
+                                    Image imageSource = new System.Drawing.Bitmap(Path.Combine(AppFolder(), "Other", "OCRSampleSource.bmp"));
                                     ParseImage(imageSource,MiLANGUAGES.miLANG_ENGLISH, true);
                                 }
                                 catch (COMException)
@@ -458,7 +459,7 @@ namespace GrabberInterfaces
             // tag follows it.
             while( (pos1 > 0) && (pos2 > pos1) )
             {
-                result = result.Substring(0,pos1-1) + result.Substring(pos2+8);
+                result = result.Substring(0,pos1) + result.Substring(pos2+9);
                 //THESE SECOND lines
                 pos1 = result.IndexOf("<script", 1);
                 pos2 = result.IndexOf("</script>", 1);
@@ -636,6 +637,48 @@ namespace GrabberInterfaces
             }
         }
         
+        /// <summary>
+        /// OCR of an image through MODI, unless OCR was found unavailable. An image smaller than
+        /// minWidth x minHeight is enlarged first; the image is saved as a TIFF in the OCR temp
+        /// folder, and MODI reads and recognizes it there.
+        /// </summary>
+        private void ParseImage(Image image, MiLANGUAGES language, bool disposeSourceImage)
+        {
+            if (!OCRavailable)
+                return;
+            bool ownImage = disposeSourceImage;
+            if (image.Width < minWidth || image.Height < minHeight)
+            {
+                image = ResizeImage(image, Math.Max(image.Width, minWidth), Math.Max(image.Height, minHeight), disposeSourceImage);
+                ownImage = true;
+            }
+            string file = (tmpFolderOCR ?? Path.GetTempPath()) + Guid.NewGuid() + ".tif";
+            try
+            {
+                image.Save(file, System.Drawing.Imaging.ImageFormat.Tiff);
+                Document document;
+                try
+                {
+                    document = new Document();
+                }
+                catch (DllNotFoundException e)
+                {
+                    // A system without COM has no MODI either: this is reported as COM reports a
+                    // class that is not registered.
+                    throw new COMException(e.Message, unchecked((int)0x80040154));
+                }
+                document.Create(file);
+                document.OCR(language, true, true);
+                document.Close(false);
+            }
+            finally
+            {
+                if (ownImage)
+                    image.Dispose();
+                File.Delete(file);
+            }
+        }
+
         public string getHTML(Uri url, RequestParams param)
         {
             string result = string.Empty;

@@ -387,8 +387,8 @@ namespace LANVAFENOracle
                 cacheKey = "*" + strHTML;
             else
                 cacheKey = strHTML;
-            // The lookup and the add are not in one lock, so two threads can compute the same key;
-            // Add then throws on the duplicate.
+            // The lookup and the store are not in one lock, so two threads can compute the same
+            // key; the later one stores the same result again.
             if (cache.ContainsKey (cacheKey))
                 return cache [cacheKey];
             string result;
@@ -398,7 +398,7 @@ namespace LANVAFENOracle
                 result = MultiRowTrim (HttpUtility.HtmlDecode (StripWhiteSpace(StripComments(strHTML), " ")));
             lock (cache.SyncRoot)
             {
-                cache.Add (cacheKey, result);
+                cache [cacheKey] = result;
             }
             return result;
         }

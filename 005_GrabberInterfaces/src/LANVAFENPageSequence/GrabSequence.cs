@@ -73,7 +73,7 @@ namespace GrabberInterfaces.LANVAFENPageSequence
                 System.Collections.IEnumerator en = LastSequence.GetEnumerator();
                 if (en.MoveNext())
                 {
-                    LANVAFEN.Grabers.CacheItem chi = ((PageSequenceItem)en.Current).GrabResults;
+                    CacheItem chi = ((PageSequenceItem)en.Current).GrabResults;
                     if (chi != null)
                         averagelen = chi.CatchedTable.Length;
 
