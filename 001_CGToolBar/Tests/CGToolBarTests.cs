@@ -1,0 +1,147 @@
+using System;
+using System.ComponentModel;
+using System.IO;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using System.Xml;
+using BandObjectLib;
+using Microsoft.Win32;
+using mshtml;
+using Xunit;
+
+namespace CGToolBar.Tests
+{
+    /// <summary>
+    /// J1-J3: the band made in a window as IE makes it, with the install folder (holding the
+    /// ContentGrabber.exe stand-in) and a fresh shared folder set in the registry.
+    /// </summary>
+    public class CGToolBarTests : IDisposable
+    {
+        private readonly string shared = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString());
+        private readonly string install = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/');
+        private readonly object[] installed;
+        private readonly Form window = new Form();
+        private readonly CGToolBar band = new CGToolBar();
+
+        public CGToolBarTests()
+        {
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\SeldaRen"))
+            {
+                installed = new[] { key.GetValue("LANVAFENGrabber"), key.GetValue("Shared") };
+                key.SetValue("LANVAFENGrabber", install);
+                key.SetValue("Shared", shared);
+            }
+            HTMLDocumentClass page = new HTMLDocumentClass();
+            page.url = "http://list.example/plumbers?page=2";
+            page.cookie = "session=s42";
+            band.Explorer = new Browser { Document = page };
+            window.Controls.Add(band);
+        }
+
+        public void Dispose()
+        {
+            window.Dispose();
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\SeldaRen"))
+            {
+                string[] names = { "LANVAFENGrabber", "Shared" };
+                for (int i = 0; i < names.Length; i++)
+                {
+                    if (installed[i] == null)
+                        key.DeleteValue(names[i], false);
+                    else
+                        key.SetValue(names[i], installed[i]);
+                }
+            }
+            if (Directory.Exists(shared))
+                Directory.Delete(shared, true);
+        }
+
+        private Button GrabButton
+        {
+            get { return (Button)band.Controls[0]; }
+        }
+
+        private void Show()
+        {
+            window.Show();
+            Application.DoEvents();
+        }
+
+        [Fact]
+        public void StartUpSeedsTheSharedFolder()
+        {
+            Show();
+            XmlDocument xml = new XmlDocument();
+            xml.Load(Path.Combine(shared, "CGToolBar.xml"));
+            Assert.Equal("Web Content Grabber", xml.SelectSingleNode("cgtoolbar/@name").Value);
+            Assert.Equal("", xml.SelectSingleNode("cgtoolbar/site/@url").Value);
+            Assert.Equal("LANVAFEN", band.Title);
+            Assert.Equal(2, GrabButton.ImageList.Images.Count);
+        }
+
+        [Fact]
+        public void WithoutTheKeyNothingIsMade()
+        {
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\SeldaRen"))
+            {
+                key.DeleteValue("LANVAFENGrabber");
+                key.DeleteValue("Shared");
+            }
+            Show();
+            Assert.False(Directory.Exists(shared));
+        }
+
+        [Fact]
+        public void GrabSavesThePageAndStartsContentGrabber()
+        {
+            string log = Path.Combine(install, "ContentGrabber.log");
+            File.Delete(log);
+            Show();
+            GrabButton.PerformClick();
+            XmlDocument xml = new XmlDocument();
+            xml.Load(Path.Combine(shared, "CGToolBar.xml"));
+            Assert.Equal("http://list.example/plumbers?page=2", xml.SelectSingleNode("cgtoolbar/site/@url").Value);
+            Assert.Equal("session=s42", xml.SelectSingleNode("cgtoolbar/site/@cookie").Value);
+            for (int i = 0; i < 100 && !File.Exists(log); i++)
+                Thread.Sleep(100);
+            Assert.Equal("ContentGrabber started with: /t", File.ReadAllText(log).Trim());
+        }
+
+        [Fact]
+        public void HoverSwapsIconAndColourAndShowsTheTooltip()
+        {
+            Show();
+            MethodInfo raise = typeof(Control).GetMethod("OnMouseEnter", BindingFlags.NonPublic | BindingFlags.Instance);
+            raise.Invoke(GrabButton, new object[] { EventArgs.Empty });
+            Assert.Equal(1, GrabButton.ImageIndex);
+            Assert.Equal(System.Drawing.Color.Black, GrabButton.ForeColor);
+            Assert.Equal("Parse page content into column-wize format", TooltipOf(GrabButton));
+
+            typeof(Control).GetMethod("OnMouseLeave", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(GrabButton, new object[] { EventArgs.Empty });
+            Assert.Equal(0, GrabButton.ImageIndex);
+            Assert.Equal(System.Drawing.Color.Gray, GrabButton.ForeColor);
+        }
+
+        /// <summary>
+        /// A ToolTip listens to the control's MouseEnter, which is how the band's one is found.
+        /// </summary>
+        private static string TooltipOf(Control control)
+        {
+            EventHandlerList events = (EventHandlerList)typeof(Component).GetProperty("Events", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(control);
+            foreach (FieldInfo field in typeof(Control).GetFields(BindingFlags.NonPublic | BindingFlags.Static))
+            {
+                Delegate handlers = field.Name.Contains("MouseEnter") ? events[field.GetValue(null)] : null;
+                if (handlers == null)
+                    continue;
+                foreach (Delegate handler in handlers.GetInvocationList())
+                {
+                    ToolTip tip = handler.Target as ToolTip;
+                    if (tip != null)
+                        return tip.GetToolTip(control);
+                }
+            }
+            return null;
+        }
+    }
+}
