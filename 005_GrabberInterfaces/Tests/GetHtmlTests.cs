@@ -37,8 +37,8 @@ namespace GrabberInterfaces.Tests
         }
 
         /// <summary>
-        /// /login sets a cookie, /echo answers with the request's method, cookie and body, and
-        /// /frames is a frameset of /echo and /menu.
+        /// /login sets a cookie, /echo answers with the request's method, cookie, body and query,
+        /// /frames is a frameset of /echo and /menu, and /cafe is UTF-8 text.
         /// </summary>
         private void Serve()
         {
@@ -59,6 +59,9 @@ namespace GrabberInterfaces.Tests
                         break;
                     case "/menu":
                         page = "<ul><li>Plumbers</li></ul>";
+                        break;
+                    case "/cafe":
+                        page = "Caf\u00e9 Rouge";
                         break;
                     default:
                         string body = new StreamReader(context.Request.InputStream).ReadToEnd();
@@ -86,7 +89,10 @@ namespace GrabberInterfaces.Tests
             param.Cookies = new CookieCollection();
             Assert.Equal("<p>welcome</p>", scriptlet.getHTML(new Uri(root + "login"), param));
             Assert.Equal("GET session=s42  ", scriptlet.getHTML(new Uri(root + "echo"), param));
-            Assert.Equal(Encoding.UTF8, param.Encoding ?? Encoding.UTF8);
+            // The page's charset is used unless the request sets an encoding.
+            Assert.Equal("Caf\u00e9 Rouge", scriptlet.getHTML(new Uri(root + "cafe"), param));
+            param.Encoding = Encoding.GetEncoding("ISO-8859-1");
+            Assert.Equal("Caf\u00c3\u00a9 Rouge", scriptlet.getHTML(new Uri(root + "cafe"), param));
 
             param.Postdata = Encoding.ASCII.GetBytes("name=Acme&city=Boston");
             Assert.Equal("POST session=s42 name=Acme&city=Boston ", scriptlet.getHTML(new Uri(root + "echo"), param));
