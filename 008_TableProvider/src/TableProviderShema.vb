@@ -163,7 +163,7 @@ Public Class TableProviderShema
     ''' The primary-table column that reads the given field, or Nothing.
     ''' </summary>
     Public Overloads Function Find(ByVal ordinal As Integer) As TableProviderPropertyDescriptor
-        For Each column As TableProviderPropertyDescriptor In ToArray()
+        For Each column As TableProviderPropertyDescriptor In Me
             If column.Table_RelationName = String.Empty AndAlso column.FieldIndex = ordinal Then Return column
         Next
         Return Nothing
