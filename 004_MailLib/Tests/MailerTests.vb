@@ -133,6 +133,33 @@ Public Class MailerTests
     End Sub
 
     <Fact>
+    Public Sub AMistypedRecipientIsReportedAloneAndTheOthersGetTheirMail()
+        Dim sent As IList = Nothing
+        Dim failed As New ArrayList
+        Dim errorSeen As Exception = Nothing
+        Dim tag As ITableProviderItem = Nothing
+        AddHandler mailer.successfullySentTo, Sub(mails) sent = mails
+        AddHandler mailer.failedSendingTo, Sub(ex, mails, ByRef t)
+                                               errorSeen = ex
+                                               failed.AddRange(mails)
+                                               tag = t
+                                           End Sub
+        Dim table As New DataTable()
+        table.Columns.Add("Email")
+        table.Rows.Add("kay mooring.test")
+        Dim entry As Object = New DatasetTableProvider(table).Item(0)
+        mailer.sendTo(New String() {"ivy@mooring.test", "kay mooring.test", "jo@mooring.test"})
+        Assert.False(mailer.Send(False, entry))
+        Assert.IsType(Of FormatException)(errorSeen)
+        Assert.Equal(New String() {"kay mooring.test"}, failed.Cast(Of String)().ToArray())
+        Assert.Same(entry, tag)
+        Assert.Equal(New String() {"ivy@mooring.test", "jo@mooring.test"}, sent.Cast(Of String)().ToArray())
+        Dim output As String = Messages(2)
+        Assert.Contains("To: ivy@mooring.test", output)
+        Assert.Contains("To: jo@mooring.test", output)
+    End Sub
+
+    <Fact>
     Public Sub SeparateThreadReturnsAtOnceAndTheEventsFollow()
         Dim sent As New ManualResetEvent(False)
         Dim sendingThread As Integer = 0
