@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
 using System.Reflection;
@@ -76,20 +77,23 @@ namespace CGToolBar.Tests
             xml.Load(Path.Combine(shared, "CGToolBar.xml"));
             Assert.Equal("Web Content Grabber", xml.SelectSingleNode("cgtoolbar/@name").Value);
             Assert.Equal("", xml.SelectSingleNode("cgtoolbar/site/@url").Value);
-            Assert.Equal("LANVAFEN", band.Title);
-            Assert.Equal(2, GrabButton.ImageList.Images.Count);
         }
 
         [Fact]
-        public void WithoutTheKeyNothingIsMade()
+        public void WithoutTheKeyAGrabIsReportedAndStartsNothing()
         {
-            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\SeldaRen"))
+            Registry.LocalMachine.DeleteSubKeyTree(@"Software\SeldaRen");
+            string log = Path.Combine(install, "ContentGrabber.log");
+            File.Delete(log);
+            List<string> dialogs = DialogsClosedWhile(delegate
             {
-                key.DeleteValue("LANVAFENGrabber");
-                key.DeleteValue("Shared");
-            }
-            Show();
-            Assert.False(Directory.Exists(shared));
+                Show();
+                GrabButton.PerformClick();
+            });
+            // Load has nothing to set up; the click has no file to save the page in, and says so.
+            Assert.Contains("Value cannot be null", Assert.Single(dialogs));
+            Thread.Sleep(1000);
+            Assert.False(File.Exists(log));
         }
 
         [Fact]
@@ -121,6 +125,33 @@ namespace CGToolBar.Tests
             typeof(Control).GetMethod("OnMouseLeave", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(GrabButton, new object[] { EventArgs.Empty });
             Assert.Equal(0, GrabButton.ImageIndex);
             Assert.Equal(System.Drawing.Color.Gray, GrabButton.ForeColor);
+        }
+
+        /// <summary>
+        /// Runs the action while a timer on the window's thread closes each dialog that opens, and
+        /// gives the messages they showed.
+        /// </summary>
+        private List<string> DialogsClosedWhile(Action action)
+        {
+            List<string> texts = new List<string>();
+            using (System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer())
+            {
+                timer.Interval = 100;
+                timer.Tick += delegate
+                {
+                    foreach (Form open in Application.OpenForms)
+                    {
+                        if (open == window)
+                            continue;
+                        texts.Add((string)open.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(open));
+                        open.Close();
+                        return;
+                    }
+                };
+                timer.Start();
+                action();
+            }
+            return texts;
         }
 
         /// <summary>

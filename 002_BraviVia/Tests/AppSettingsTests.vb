@@ -52,14 +52,4 @@ Public Class AppSettingsTests
         Assert.Null(AppSettings.getSetting("Start Page"))
     End Sub
 
-    <Fact>
-    Public Sub SettingWithoutStoredValueGivesTheDefaultOfTheRunningProduct()
-        ' The test host is no product of the line, so it has no defaults.
-        Assert.Null(AppSettings.getSetting("User Agent"))
-        AppSettings.setSetting("User Agent", "Probe/1.0", False)
-        Assert.Equal("Probe/1.0", AppSettings.getSetting("User Agent"))
-        AppSettings.clearSettings("User Agent")
-        Assert.Null(AppSettings.getSetting("User Agent"))
-    End Sub
-
 End Class

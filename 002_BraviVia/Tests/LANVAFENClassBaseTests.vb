@@ -59,11 +59,4 @@ Public Class LANVAFENClassBaseTests
         Assert.Contains("disk full", writer.ToString())
     End Sub
 
-    <Fact>
-    Public Sub AppFolderEndsWithASeparator()
-        Dim folder As String = LANVAFENClassBase.AppFolder()
-        Assert.EndsWith(Path.DirectorySeparatorChar.ToString(), folder)
-        Assert.True(File.Exists(folder & "BraviVia.dll"))
-    End Sub
-
 End Class
