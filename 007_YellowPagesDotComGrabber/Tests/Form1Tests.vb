@@ -32,7 +32,7 @@ Public Class Form1Tests
 
     Private ReadOnly Property Grid() As DataGridView
         Get
-            Return CType(main.Controls(0), DataGridView)
+            Return CType(main.Controls.Find("grid", True)(0), DataGridView)
         End Get
     End Property
 
@@ -43,10 +43,10 @@ Public Class Form1Tests
     End Property
 
     ''' <summary>
-    ''' Clicks the command, answering each dialog it opens: a file dialog with the file name, a
+    ''' Clicks the command's button, found by its name, answering each dialog it opens: a file dialog with the file name, a
     ''' message box by closing it. Returns what the dialogs showed, joined by " | ".
     ''' </summary>
-    Private Function Command(ByVal caption As String, Optional ByVal fileName As String = Nothing) As String
+    Private Function Command(ByVal buttonName As String, Optional ByVal fileName As String = Nothing) As String
         Dim shown As New List(Of String)
         Dim done As Boolean = False
         Dim answering As New Thread(Sub()
@@ -64,9 +64,7 @@ Public Class Form1Tests
                                         End While
                                     End Sub)
         answering.Start()
-        For Each button As Control In main.Controls(2).Controls
-            If button.Text = caption Then CType(button, Button).PerformClick()
-        Next
+        CType(main.Controls.Find(buttonName, True)(0), Button).PerformClick()
         done = True
         answering.Join()
         Return String.Join(" | ", shown)
@@ -87,47 +85,48 @@ Public Class Form1Tests
     End Function
 
     <Fact>
-    Public Sub WindowShowsTheResultsAndTheProgressOfCopying()
+    Public Sub WindowShowsTheResultsAboveItsProgressBar()
         Assert.Equal(New String() {"Title", "Address", "Phone"}, Grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText).ToArray())
         Assert.Equal("Bolt & Sons", Grid.Rows(1).Cells(0).Value)
-        Assert.Equal(2, main.resultsRecordCount)
-        Dim progress As ProgressBar = CType(main.Controls(1), ProgressBar)
-        Command("Copy")
-        ' The copy sized the bar to the results and set it back when done.
-        Assert.Equal(3, progress.Maximum)
-        Assert.Equal(0, progress.Value)
+        Dim progress As Control = main.Controls.Find("progress", True)(0)
+        Assert.True(progress.Visible)
+        Assert.True(progress.Top >= Grid.Bottom)
     End Sub
 
     <Fact>
     Public Sub ResultsAreCopiedAndSavedAsCsvAndTab()
-        Command("Copy")
+        Dim progress As ProgressBar = CType(main.Controls.Find("progress", True)(0), ProgressBar)
+        Command("butCopy")
+        ' The copy sized the bar to the results and set it back when done.
+        Assert.Equal(3, progress.Maximum)
+        Assert.Equal(0, progress.Value)
         Assert.Equal("Acme Plumbing, Inc" & vbTab & "12 Main St, Boston" & vbTab & "(617) 555-0100" & vbCrLf & "Bolt & Sons" & vbTab & "40 Elm St" & vbTab & "(617) 555-0142", Clipboard.GetText())
 
         Dim tab As String = Path.Combine(folder, "results.txt")
-        Assert.Equal("Save As", Command("Save as TAB", tab))
+        Assert.Equal("Save As", Command("butSaveTAB", tab))
         Assert.Equal(Clipboard.GetText(), File.ReadAllText(tab))
 
         ' CSV turns the commas of title and address into semicolons.
         Dim csv As String = Path.Combine(folder, "results.csv")
-        Command("Save as CSV", csv)
+        Command("butSaveCSV", csv)
         Assert.Equal("Acme Plumbing; Inc,12 Main St; Boston,(617) 555-0100" & vbCrLf & "Bolt & Sons,40 Elm St,(617) 555-0142", File.ReadAllText(csv))
     End Sub
 
     <Fact>
     Public Sub ResultsAreAddedFromTheClipboardAndFromFiles()
         Clipboard.SetText("Coil Co,1 Oak Rd,(617) 555-0111" & vbCrLf & "Drain Co,2 Pine Rd,(617) 555-0122")
-        Assert.Equal("", Command("Add from clipboard"))
+        Assert.Equal("", Command("butAddFromClipboard"))
         Assert.Equal(4, main.resultsRecordCount)
         Assert.Equal("2 Pine Rd", Results.Rows(3)("Address"))
 
         Dim tab As String = Path.Combine(folder, "more.txt")
         File.WriteAllText(tab, "Ever Co" & vbTab & "3 Elm Rd" & vbTab & "(617) 555-0133" & vbLf & "Flow Co" & vbTab & "4 Ash Rd" & vbTab & "(617) 555-0144")
-        Command("Add from file", tab)
+        Command("butAddFromFile", tab)
         Assert.Equal(6, main.resultsRecordCount)
         Assert.Equal("(617) 555-0144", Results.Rows(5)("Phone"))
 
         Clipboard.SetText("no delimiters here")
-        Assert.EndsWith("Unknown format", Command("Add from clipboard"))
+        Assert.EndsWith("Unknown format", Command("butAddFromClipboard"))
         Assert.Equal(6, main.resultsRecordCount)
     End Sub
 
@@ -135,12 +134,12 @@ Public Class Form1Tests
     Public Sub ResultsAreMergedIntoAnExistingFileInItsFormat()
         Dim csv As String = Path.Combine(folder, "earlier.csv")
         File.WriteAllText(csv, "Coil Co,1 Oak Rd,(617) 555-0111")
-        Assert.Equal("Open", Command("Merge into file", csv))
+        Assert.Equal("Open", Command("butMerge", csv))
         Assert.Equal("Coil Co,1 Oak Rd,(617) 555-0111" & vbCrLf & "Acme Plumbing; Inc,12 Main St; Boston,(617) 555-0100" & vbCrLf & "Bolt & Sons,40 Elm St,(617) 555-0142", File.ReadAllText(csv))
 
         Dim plain As String = Path.Combine(folder, "notes.txt")
         File.WriteAllText(plain, "just a note")
-        Assert.EndsWith("Unknown file format", Command("Merge into file", plain))
+        Assert.EndsWith("Unknown file format", Command("butMerge", plain))
         Assert.Equal("just a note", File.ReadAllText(plain))
     End Sub
 
@@ -151,8 +150,8 @@ Public Class Form1Tests
         Environment.SetEnvironmentVariable("PATH", here & ":" & Environment.GetEnvironmentVariable("PATH"))
         Dim log As String = Path.Combine(here, "EXPLORER.log")
         File.Delete(log)
-        Command("Website")
-        Command("Order")
+        Command("butWebsite")
+        Command("butOrder")
         For i As Integer = 1 To 50
             If File.Exists(log) AndAlso File.ReadAllLines(log).Length = 2 Then Exit For
             Thread.Sleep(100)

@@ -3,38 +3,18 @@
 ''' reports its copying on, and a button for each command of the file and website modules.
 ''' </summary>
 Public Class Form1
-    Inherits Form
 
     Private results As New DataTable("Results")
-    Private grid As New DataGridView
-    Private progress As New ProgressBar
-    Private commands As New FlowLayoutPanel
 
     Public Sub New()
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
         ' The columns a listing needs; the file module treats the first two as title and address.
         results.Columns.Add("Title")
         results.Columns.Add("Address")
         results.Columns.Add("Phone")
-        Text = "Yellow Pages Grabber"
-        Size = New Drawing.Size(700, 450)
-        grid.Dock = DockStyle.Fill
-        ' Results come from the commands, not from typing into the grid.
-        grid.AllowUserToAddRows = False
         grid.DataSource = results
-        progress.Dock = DockStyle.Bottom
-        commands.Dock = DockStyle.Top
-        commands.AutoSize = True
-        AddCommand("Copy", Sub() copyResult(results, "CLIP"))
-        AddCommand("Save as CSV", Sub() copyResult(results, "CSV"))
-        AddCommand("Save as TAB", Sub() copyResult(results, "TAB"))
-        AddCommand("Add from clipboard", Sub() AddClipBoardToResults(results))
-        AddCommand("Add from file", Sub() AddFileToResults(results))
-        AddCommand("Merge into file", Sub() mergeResultsToFile(results))
-        AddCommand("Website", Sub() showWebsite())
-        AddCommand("Order", Sub() showWebsite("order"))
-        Controls.Add(grid)
-        Controls.Add(progress)
-        Controls.Add(commands)
         Module_FileGenerators.progressBar = progress
         Module_FileGenerators.owner = Me
     End Sub
@@ -45,12 +25,36 @@ Public Class Form1
         End Get
     End Property
 
-    Private Sub AddCommand(ByVal caption As String, ByVal command As Action)
-        Dim button As New Button
-        button.Text = caption
-        button.AutoSize = True
-        AddHandler button.Click, Sub() command()
-        commands.Controls.Add(button)
+    Private Sub butCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCopy.Click
+        copyResult(results, "CLIP")
+    End Sub
+
+    Private Sub butSaveCSV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSaveCSV.Click
+        copyResult(results, "CSV")
+    End Sub
+
+    Private Sub butSaveTAB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSaveTAB.Click
+        copyResult(results, "TAB")
+    End Sub
+
+    Private Sub butAddFromClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAddFromClipboard.Click
+        AddClipBoardToResults(results)
+    End Sub
+
+    Private Sub butAddFromFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAddFromFile.Click
+        AddFileToResults(results)
+    End Sub
+
+    Private Sub butMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butMerge.Click
+        mergeResultsToFile(results)
+    End Sub
+
+    Private Sub butWebsite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butWebsite.Click
+        showWebsite()
+    End Sub
+
+    Private Sub butOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOrder.Click
+        showWebsite("order")
     End Sub
 
 End Class

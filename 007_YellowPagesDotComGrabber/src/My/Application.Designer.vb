@@ -1,14 +1,15 @@
+Option Strict On
+Option Explicit On
+
+
 Namespace My
 
-    ''' <summary>
-    ''' The program starts with its main window, Form1.
-    ''' </summary>
     Partial Friend Class MyApplication
 
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.YellowPagesDotComGrabber.Form1
         End Sub
 
     End Class
-
 End Namespace
