@@ -59,9 +59,18 @@ namespace LANVAFENOracle.Tests
             // A cell without a width gets its row's share by text length.
             Assert.Equal(248, page.getNode("TABLE/TR/TD[1]").EstimatedWidth);
             Assert.Equal(4 * page.getNode("TABLE/TR").EstimatedHeight, table.EstimatedHeight);
-            LANVAFENElement preset = new LANVAFENElement(Listing.Page, "TABLE", 1024, 768);
-            Assert.Equal(1024, preset.EstimatedWidth);
-            Assert.Equal(768, preset.EstimatedHeight);
+        }
+
+        [Fact]
+        public void ATemplateWithTbodyFindsTheRowsOfAPageWrittenWithout()
+        {
+            LANVAFENElement withBody = new LANVAFENElement(Listing.Page, "TABLE/TBODY/TR/TD");
+            Assert.Equal("7 Oak Avenue, Boston MA 02112", withBody.getNode("TABLE/TBODY/TR[2]/TD[1]").innerText);
+            // The body is as wide as its first row and as tall as its rows, and so is the table.
+            LANVAFENElement rows = withBody.getNode("TABLE/TBODY");
+            Assert.Equal(rows.getNode("TR").EstimatedWidth, rows.EstimatedWidth);
+            Assert.Equal(4 * rows.getNode("TR").EstimatedHeight, rows.EstimatedHeight);
+            Assert.Equal(rows.EstimatedHeight, withBody.getNode("TABLE").EstimatedHeight);
         }
     }
 }

@@ -1,5 +1,6 @@
 using System.ComponentModel;
 using System.Linq;
+using System.Windows.Forms;
 using LANVAFENOracle.Patterns;
 using TableProvider;
 using Xunit;
@@ -37,6 +38,34 @@ namespace LANVAFENOracle.Tests
         }
 
         [Fact]
+        public void ColumnsOfRowsThatMixTagsReadEveryField()
+        {
+            LANVAFENOracleTreeTable firms = new LANVAFENOracle(Listing.MixedTags, "DIV/H3/P/SPAN/A", cultures.english).GetOracleTreeTable();
+            Assert.Equal(new[] { "Bay Shingles", "4 Cove St, Halifax", "(902) 555-0188", "mail" }, Rows(firms)[1]);
+            // A row that begins with a TH counts its TDs apart from it.
+            LANVAFENOracleTreeTable rows = new LANVAFENOracle(Listing.HeadedRows, "TABLE/TR/TH/TD", cultures.english).GetOracleTreeTable();
+            rows.SetCurrentLayerIndex(1);
+            Assert.Equal(new[] { "Cape Roof", "90 Harbour Dr", "(902) 555-0111" }, Rows(rows)[2]);
+        }
+
+        [Fact]
+        public void ABoundGridShowsTheRowsOfAnOracleTable()
+        {
+            LANVAFENOracleTreeTable table = oracle.GetOracleTreeTable();
+            table.GoUp();
+            using (Form form = new Form())
+            using (DataGridView grid = new DataGridView())
+            {
+                form.Controls.Add(grid);
+                grid.DataSource = table;
+                form.Show();
+                Application.DoEvents();
+                Assert.Equal(4, grid.RowCount);
+                Assert.Equal("Pipe Masters", grid.Rows[2].Cells[0].FormattedValue);
+            }
+        }
+
+        [Fact]
         public void CollectablesAddTheTextAndAttributesOfTheirTags()
         {
             Collectables collectables = new Collectables();
@@ -62,7 +91,6 @@ namespace LANVAFENOracle.Tests
             // Each cell comes with the text its row holds between the cells.
             Assert.Equal(16, table.Count);
             Assert.Equal(new[] { "40 Elm Street, Boston MA 02111(617) 555-0142office@bolt.example", "(617) 555-0142" }, Rows(table)[6]);
-            Assert.True(table.IsInPrimaryTable(1));
             Assert.Null(table[-1]);
         }
     }

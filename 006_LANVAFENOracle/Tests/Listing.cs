@@ -16,5 +16,23 @@ namespace LANVAFENOracle.Tests
 </table>
 <p>Call <b>now</b> for a quote</p>
 </body></html>";
+
+        /// <summary>
+        /// Firms whose rows mix tags: a heading, a paragraph, a span and a link.
+        /// </summary>
+        public const string MixedTags = @"<html><body><h1>Roofers</h1>
+<div><h3>Anchor Roofing</h3><p>12 Pier Rd, Halifax</p><span>(902) 555-0123</span><a href=""mailto:quotes@anchor.example"">mail</a></div>
+<div><h3>Bay Shingles</h3><p>4 Cove St, Halifax</p><span>(902) 555-0188</span><a href=""mailto:info@bay.example"">mail</a></div>
+<div><h3>Cape Roof Co</h3><p>90 Harbour Dr, Dartmouth</p><span>(902) 555-0111</span><a href=""mailto:cape@cape.example"">mail</a></div>
+</body></html>";
+
+        /// <summary>
+        /// A table whose rows begin with a TH.
+        /// </summary>
+        public const string HeadedRows = @"<html><body><table>
+<tr><th>Anchor Roofing</th><td>12 Pier Rd, Halifax</td><td>(902) 555-0123</td></tr>
+<tr><th>Bay Shingles</th><td>4 Cove St, Halifax</td><td>(902) 555-0188</td></tr>
+<tr><th>Cape Roof</th><td>90 Harbour Dr</td><td>(902) 555-0111</td></tr>
+</table></body></html>";
     }
 }

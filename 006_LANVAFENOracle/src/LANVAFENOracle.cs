@@ -489,7 +489,7 @@ namespace LANVAFENOracle
 
 		public IEnumerator GetEnumerator()
 		{
-			throw new InvalidOperationException(notImplementedMessage);
+			return new TableProviderEnumerator(this);
 		}
 		#endregion
 

@@ -409,9 +409,9 @@ namespace LANVAFENOracle
         }
 		
         /// <summary>
-        /// Builds a path like "TABLE[0]/TBODY[1]/TR[2]", where each index is the position among all
-        /// siblings rather than among same-tag siblings. The path stops at stopAt or below BODY,
-        /// and BODY itself is never included.
+        /// Builds a path like "TABLE[0]/TBODY[0]/TR[2]", where each index counts the same-tag
+        /// siblings before the element, as LANVAFENElement.getNode reads it. The path stops at
+        /// stopAt or below BODY, and BODY itself is never included.
         /// </summary>
         public static string genLANVAFENElementPath (LANVAFENElement anElem, LANVAFENElement stopAt)
         {
@@ -426,8 +426,9 @@ namespace LANVAFENOracle
 				int pos = 0;
 				// The element must be among its parent's children; otherwise the index runs past
 				// the end and throws.
-				while (!parent.childNodes[pos].Equals(anElem))
-					pos++;
+				for (int i = 0; !parent.childNodes[i].Equals(anElem); i++)
+					if (parent.childNodes[i].TagName == anElem.TagName)
+						pos++;
                 sb.Append("[");
                 sb.Append(pos);
                 sb.Append("]");
@@ -437,8 +438,9 @@ namespace LANVAFENOracle
                 while ((!anElem.Equals(stopAt)) && (anElem.TagName != "BODY"))
 				{
 					pos = 0;
-					while (!parent.childNodes[pos].Equals(anElem))
-						pos++;
+					for (int i = 0; !parent.childNodes[i].Equals(anElem); i++)
+						if (parent.childNodes[i].TagName == anElem.TagName)
+							pos++;
                     sb.Insert(0, "/");
                     sb.Insert(0, "]");
                     sb.Insert(0, pos);

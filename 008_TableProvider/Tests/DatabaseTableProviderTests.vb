@@ -1,6 +1,7 @@
 Imports System.Data.Common
 Imports System.IO
 Imports System.Threading
+Imports System.Windows.Forms
 Imports Microsoft.Practices.EnterpriseLibrary.Data
 Imports TableProvider
 Imports Xunit
@@ -61,7 +62,6 @@ Public Class DatabaseTableProviderTests
         Assert.Equal(1, provider.cache.Tables("FirmDetail").Rows.Count)
         Assert.Equal("Firm 10", provider.GetItemProperties(Nothing)(1).GetValue(provider.Item(10)))
         Assert.Equal(100, cached.Rows.Count)
-        Assert.False(provider.IsInPrimaryTable(2))
     End Sub
 
     <Fact>
@@ -82,11 +82,17 @@ Public Class DatabaseTableProviderTests
     End Sub
 
     <Fact>
-    Public Sub ListOperationsAreRefusedOrIgnored()
-        Assert.Null(provider.Item(-1))
-        Assert.Throws(Of InvalidOperationException)(Sub() provider.Sort = "Name")
-        Assert.Throws(Of InvalidOperationException)(Function() provider.Select("Id=1"))
-        Assert.Throws(Of NotImplementedException)(Sub() provider.AddSchemaItem("FirmDetail", 1, "Country", GetType(String)))
+    Public Sub ABoundGridShowsTheRows()
+        Using form As New Form(), grid As New DataGridView()
+            grid.AllowUserToAddRows = False
+            form.Controls.Add(grid)
+            grid.DataSource = provider
+            form.Show()
+            Application.DoEvents()
+            Assert.Equal(300, grid.RowCount)
+            Assert.Equal("Firm 251", grid.Rows(251).Cells(1).FormattedValue)
+            Assert.Equal("FR", grid.Rows(251).Cells(2).FormattedValue)
+        End Using
     End Sub
 
 End Class

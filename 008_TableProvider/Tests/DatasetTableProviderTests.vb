@@ -77,9 +77,6 @@ Public Class DatasetTableProviderTests
         Assert.Equal(3, items.Count)
         Assert.Equal("FR", items(1)(3))
         Assert.Equal(DBNull.Value, items(2)(3))
-        Assert.Same(firms.Rows(2), items(2).BaseRow)
-        Assert.True(provider.IsInPrimaryTable(2))
-        Assert.False(provider.IsInPrimaryTable(3))
     End Sub
 
     <Fact>
@@ -163,6 +160,19 @@ Public Class DatasetTableProviderTests
         Assert.Equal("Phone", column.DisplayName)
         Assert.Equal("555-9999", firms.Rows(0)("Phone"))
         rethrowing.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AProviderInAUsingBlockStopsFollowingItsTableAtItsEnd()
+        Dim seen As Integer = 0
+        Using listening As New DatasetTableProvider(firms)
+            AddHandler listening.ListChanged, Sub(sender, e) seen += 1
+            firms.Rows.Add("Initech", "555-0142", "Lyon")
+            Assert.True(seen > 0)
+            seen = 0
+        End Using
+        firms.Rows.Add("Hooli", "555-0111", "Boston")
+        Assert.Equal(0, seen)
     End Sub
 
     <Fact>

@@ -58,6 +58,9 @@ Public Class DBTableRow
             If row.IsNull(field) Then
                 Return Nothing
             End If
+            ' While the cached related table is empty its key column takes the type of this
+            ' key, so that its index and the filter below compare alike.
+            If parentObject.cache.Tables(TableName).Rows.Count = 0 Then parentObject.cache.Tables(TableName).Columns(field).DataType = row.Table.Columns(field).DataType
             Select Case row.Table.Columns(field).DataType.Name
                 Case "String"
                     ' Single quotes are doubled so the value stays inside the literal. For
@@ -336,11 +339,8 @@ Public Class DatabaseTableProvider
         Throw New InvalidOperationException(NotImplementedMessage)
     End Function
 
-    ''' <summary>
-    ''' For Each over this provider throws. Binding must go through Count and Item.
-    ''' </summary>
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Throw New InvalidOperationException(NotImplementedMessage)
+        Return New TableProviderEnumerator(Me)
     End Function
 
 #Region "IList Members"
@@ -873,7 +873,8 @@ Public Class DatabaseTableProvider
                 p += 1
             Else
                 ' Each relation gets a cache table. Its first columns are the primary key
-                ' names, typed String, followed by that relation's display columns.
+                ' names, typed String until GetParentRow gives them the key's type, followed by
+                ' that relation's display columns.
                 If Not cache.Tables.Contains(columns(i).Table_RelationName) Then
                     cache.Tables.Add(columns(i).Table_RelationName)
                     Dim s As String

@@ -4,7 +4,7 @@
 ''' table reached through the named relation.
 ''' </summary>
 Public Class DatasetTableProvider
-    Implements ITableProvider
+    Implements ITableProvider, System.IDisposable
 
     Private ds As DataSet
     Private schema As New TableProviderShema
@@ -393,7 +393,7 @@ Public Class DatasetTableProvider
 
 #End Region
 
-    Public Sub Dispose() Implements ITableProvider.Dispose
+    Public Sub Dispose() Implements ITableProvider.Dispose, System.IDisposable.Dispose
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanging
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanged
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanged

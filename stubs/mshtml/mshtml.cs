@@ -1,6 +1,7 @@
 // Stand-in for Internet Explorer's HTML engine (the mshtml interop), which is not to be had here:
 // the members LANVAFENOracle and CGToolBar call, doing the parsing with HtmlAgilityPack.
 using System.Collections;
+using System.Collections.Generic;
 using System.Text;
 using System.Text.RegularExpressions;
 using HtmlAgilityPack;
@@ -83,7 +84,29 @@ namespace mshtml
                 foreach (HtmlNode node in source.ChildNodes)
                     bodyNode.AppendChild(node.Clone());
             }
+            foreach (HtmlNode table in new List<HtmlNode>(bodyNode.Descendants("table")))
+                PutRowsInBodies(table);
             _readyState = "complete";
+        }
+
+        /// <summary>
+        /// As MSHTML does, each run of rows that a table holds directly goes into a TBODY of its
+        /// own; a THEAD, TBODY or TFOOT ends the run.
+        /// </summary>
+        private static void PutRowsInBodies(HtmlNode table)
+        {
+            HtmlNode rows = null;
+            foreach (HtmlNode child in new List<HtmlNode>(table.ChildNodes))
+            {
+                if (child.Name == "tr")
+                {
+                    if (rows == null)
+                        rows = table.InsertBefore(table.OwnerDocument.CreateElement("tbody"), child);
+                    rows.AppendChild(table.RemoveChild(child));
+                }
+                else if (child.Name == "thead" || child.Name == "tbody" || child.Name == "tfoot")
+                    rows = null;
+            }
         }
     }
 
