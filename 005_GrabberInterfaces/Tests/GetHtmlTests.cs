@@ -37,7 +37,34 @@ namespace GrabberInterfaces.Tests
         }
 
         /// <summary>
-        /// /login sets a cookie, /echo answers with the request's method, cookie, body and query,
+        /// A proxy on this machine, at the given port, that counts the requests sent through it.
+        /// </summary>
+        private class AskedProxy : IWebProxy
+        {
+            private readonly Uri address;
+            public int Asked;
+
+            public AskedProxy(int port)
+            {
+                address = new Uri("http://127.0.0.1:" + port + "/");
+            }
+
+            public ICredentials Credentials { get; set; }
+
+            public Uri GetProxy(Uri destination)
+            {
+                Interlocked.Increment(ref Asked);
+                return address;
+            }
+
+            public bool IsBypassed(Uri host)
+            {
+                return false;
+            }
+        }
+
+        /// <summary>
+        /// /login sets a cookie, /signin sets one and redirects to /menu, /echo answers with the request's method, cookie, body and query,
         /// /frames is a frameset of /echo and /menu, and /cafe is UTF-8 text.
         /// </summary>
         private void Serve()
@@ -53,6 +80,11 @@ namespace GrabberInterfaces.Tests
                     case "/login":
                         context.Response.AppendCookie(new Cookie("session", "s42"));
                         page = "<p>welcome</p>";
+                        break;
+                    case "/signin":
+                        context.Response.AppendCookie(new Cookie("session", "s43"));
+                        context.Response.Redirect(root + "menu");
+                        page = "";
                         break;
                     case "/frames":
                         page = "<frameset><frame src=\"echo?frame=1\"><frame src=\"/menu\"></frameset>";
@@ -102,12 +134,67 @@ namespace GrabberInterfaces.Tests
         }
 
         [Fact]
-        public void DeadProxiesAreTriedBeforeADirectRequest()
+        public void ACookieSetOnARedirectIsSentWithTheNextPage()
         {
-            string deadProxy = "http://127.0.0.1:" + FreePort() + "/";
-            InetCommunication.InUseProxyList.Add(new WebProxy(deadProxy));
-            InetCommunication.InUseProxyList.Add(new WebProxy(deadProxy));
+            RequestParams param = new RequestParams();
+            param.Cookies = new CookieCollection();
+            Assert.Equal("<ul><li>Plumbers</li></ul>", scriptlet.getHTML(new Uri(root + "signin"), param));
+            Assert.Equal("GET session=s43  ", scriptlet.getHTML(new Uri(root + "echo"), param));
+        }
+
+        [Fact]
+        public void DeadProxiesAreTriedInTurnBeforeADirectRequest()
+        {
+            AskedProxy first = new AskedProxy(FreePort()), second = new AskedProxy(FreePort());
+            InetCommunication.InUseProxyList.Add(first);
+            InetCommunication.InUseProxyList.Add(second);
             Assert.Equal("<p>welcome</p>", scriptlet.getHTML(new Uri(root + "login"), new RequestParams()));
+            // One try through each, one more through the next in turn, then the direct request.
+            Assert.Equal(3, first.Asked + second.Asked);
+            Assert.True(first.Asked > 0 && second.Asked > 0);
+        }
+
+        [Fact]
+        public void AConnectionResetWhilePostingGoesOnToTheNextProxy()
+        {
+            // This proxy takes the request's head and one byte of its body, then resets.
+            TcpListener resetting = new TcpListener(IPAddress.Loopback, 0);
+            resetting.Start();
+            new Thread(() =>
+            {
+                try
+                {
+                    while (true)
+                    {
+                        Socket connection = resetting.AcceptSocket();
+                        byte[] one = new byte[1];
+                        string head = "";
+                        while (!head.EndsWith("\r\n\r\n") && connection.Receive(one) == 1)
+                            head += (char)one[0];
+                        connection.Receive(one);
+                        connection.LingerState = new LingerOption(true, 0);
+                        connection.Close();
+                    }
+                }
+                catch (SocketException)
+                {
+                }
+            }) { IsBackground = true }.Start();
+            AskedProxy reset = new AskedProxy(((IPEndPoint)resetting.LocalEndpoint).Port), dead = new AskedProxy(FreePort());
+            InetCommunication.InUseProxyList.Add(reset);
+            InetCommunication.InUseProxyList.Add(dead);
+            RequestParams param = new RequestParams();
+            // Large enough to be still on its way when the reset comes.
+            param.Postdata = new byte[4000000];
+            try
+            {
+                Assert.StartsWith("POST ", scriptlet.getHTML(new Uri(root + "echo"), param));
+                Assert.True(reset.Asked > 0 && dead.Asked > 0);
+            }
+            finally
+            {
+                resetting.Stop();
+            }
         }
 
         [Fact]

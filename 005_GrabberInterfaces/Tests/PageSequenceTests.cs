@@ -66,6 +66,17 @@ namespace GrabberInterfaces.Tests
         }
 
         [Fact]
+        public void PagesArrivingInAnyOrderAreOrderedByTheirNextPageKeys()
+        {
+            PageSequenceItem[] pages = { Page(1, 1, false), Page(2, 1, false), Page(3, 1, false), Page(4, 1, true) };
+            PageSequence sequence = new PageSequence();
+            foreach (int n in new[] { 0, 3, 2, 1 })
+                sequence.Add(pages[n]);
+            Assert.Equal(new object[] { pages[3], pages[2], pages[1], pages[0] }, sequence.ToArray());
+            Assert.False(sequence.ExpectsMorePages);
+        }
+
+        [Fact]
         public void ResultsAreReadFromTheCacheWhenTheyArrive()
         {
             PageSequenceItem page = new PageSequenceItem(cache, new Uri("http://127.0.0.1/late"), null, "late");

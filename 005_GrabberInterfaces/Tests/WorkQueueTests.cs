@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
@@ -20,8 +21,7 @@ namespace GrabberInterfaces.Tests
         }
 
         /// <summary>
-        /// One scriptlet for the whole job: each one that queues work keeps an OCR temp folder,
-        /// which its finalizer deletes without looking whether another already did.
+        /// A scriptlet for each grab, as a host makes them.
         /// </summary>
         [Fact]
         public void WorkersPopEveryPieceWithinThreadsAllowedUntilStopped()
@@ -49,8 +49,11 @@ namespace GrabberInterfaces.Tests
             Assert.Equal(2, mostRunning);
             Assert.Equal(0, scriptlet.OpenThreadsCount);
             lock (statuses) Assert.Contains(statuses, s => s.StartsWith("Threads: 2; Data Snapshots: "));
+            scriptlet.Dispose();
 
-            // A second run is stopped while its first worker is busy: the queue is dropped.
+            // A second grab is stopped while its first worker is busy: the queue is dropped.
+            scriptlet = new Scriptlet();
+            scriptlet.StatusUpdate += message => { lock (statuses) statuses.Add(message); };
             scriptlet.ThreadsAllowed = 1;
             int started = 0;
             scriptlet.analiseRecords(() =>
@@ -71,6 +74,25 @@ namespace GrabberInterfaces.Tests
             lock (statuses) afterDispose = statuses.Count;
             Thread.Sleep(500);
             Assert.Equal(afterDispose, statuses.Count);
+        }
+
+        [Fact]
+        public void TwoGrabsOfOneSiteEndCleanly()
+        {
+            Scriptlet[] grabs = { new Scriptlet(), new Scriptlet() };
+            Form parent = null;
+            foreach (Scriptlet grab in grabs)
+            {
+                grab.analiseRecords(() => grab.Pop(), new[] { "a" }, new RequestParams(), ref parent, "page1");
+                grab.Dispose();
+            }
+            // Finalized one after the other, as the garbage collector does: both used one folder.
+            MethodInfo finalize = typeof(PluginBase).GetMethod("Finalize", BindingFlags.NonPublic | BindingFlags.Instance);
+            foreach (Scriptlet grab in grabs)
+            {
+                finalize.Invoke(grab, null);
+                GC.SuppressFinalize(grab);
+            }
         }
     }
 }

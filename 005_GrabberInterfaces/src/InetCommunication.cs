@@ -17,8 +17,9 @@ namespace GrabberInterfaces
     public class InetCommunication
     {
         /// <summary>
-        /// Thrown when a request gets no answer at all: no connection, or no reply in time. An
-        /// HTTP error is an answer, and its page is returned.
+        /// Thrown when a request gets no answer at all: no connection, a connection lost while
+        /// the request is sent, or no reply in time. An HTTP error is an answer, and its page is
+        /// returned.
         /// </summary>
         public class NoResponseException : Exception
         {
@@ -43,8 +44,9 @@ namespace GrabberInterfaces
         private static readonly Regex frameTag = new Regex("<i?frame\\s[^>]*?src\\s*=\\s*[\"']?([^\"'\\s>]+)[^>]*>", RegexOptions.IgnoreCase | RegexOptions.Compiled);
 
         /// <summary>
-        /// Fetches the page: a POST when postData is set, else a GET. Cookies the server sets are
-        /// added to cookies; a null encoding is taken from the answer and handed back.
+        /// Fetches the page: a POST when postData is set, else a GET. Cookies the server sets, on
+        /// the way through redirects too, are added to cookies; a null encoding is taken from the
+        /// answer and handed back.
         /// </summary>
         public string getHTML(Uri url, ref CookieCollection cookies, string referer, ref byte[] postData, ref Encoding encoding, bool useProxy)
         {
@@ -89,8 +91,14 @@ namespace GrabberInterfaces
                     throw new NoResponseException(url + ": " + e.Message, e);
                 response = (HttpWebResponse)e.Response;
             }
+            catch (IOException e)
+            {
+                throw new NoResponseException(url + ": " + e.Message, e);
+            }
             using (response)
             {
+                // The container also holds the cookies that redirects on the way set.
+                cookies.Add(request.CookieContainer.GetCookies(url));
                 cookies.Add(response.Cookies);
                 lastPage = response.ResponseUri;
                 if (encoding == null)

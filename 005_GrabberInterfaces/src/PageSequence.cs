@@ -80,9 +80,12 @@ namespace GrabberInterfaces
 						p.PreviousPage=LastInQueue;
 						this.Push(p);
 						// Each waiting page is retried after a push; a page that still does not
-						// fit goes back onto the waiting list through Add.
+						// fit goes back onto the waiting list through Add. A page pushed by the
+						// nested Add retries the list itself, which may leave it shorter than i.
 						for(int i=this.unqueuedList.Count-1; i>-1;i--)
 						{
+							if(i>=this.unqueuedList.Count)
+								continue;
 							PageSequenceItem p2=(PageSequenceItem)this.unqueuedList[i];
 							this.unqueuedList.RemoveAt(i);
 							// The recursive call re-enters the SyncRoot lock on the same thread,

@@ -174,12 +174,12 @@ namespace GrabberInterfaces
 
         /// <summary>
         /// Dispose makes the monitor loop end. The OCR temp folder and everything in it is deleted
-        /// when the object is finalized.
+        /// when the object is finalized, unless another scriptlet of the site already deleted it.
         /// </summary>
         ~PluginBase()
         {
             Dispose();
-            if (tmpFolderOCR != null && tmpFolderOCR != string.Empty)
+            if (tmpFolderOCR != null && tmpFolderOCR != string.Empty && Directory.Exists(tmpFolderOCR))
             {
                 Directory.Delete(tmpFolderOCR, true);
             }        
