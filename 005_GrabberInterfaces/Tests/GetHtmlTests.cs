@@ -155,6 +155,13 @@ namespace GrabberInterfaces.Tests
         }
 
         [Fact]
+        public void AFrameThatADeadProxyDoesNotAnswerIsAskedForDirectly()
+        {
+            InetCommunication.InUseProxyList.Add(new AskedProxy(FreePort()));
+            Assert.Equal("<frameset>GET   ?frame=1<ul><li>Plumbers</li></ul></frameset>", scriptlet.getHTML(new Uri(root + "frames"), new RequestParams()));
+        }
+
+        [Fact]
         public void AConnectionResetWhilePostingGoesOnToTheNextProxy()
         {
             // This proxy takes the request's head and one byte of its body, then resets.

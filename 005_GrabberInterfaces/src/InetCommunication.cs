@@ -121,7 +121,8 @@ namespace GrabberInterfaces
 
         /// <summary>
         /// Puts the page of each FRAME and IFRAME in place of its tag, fetched with GET from the
-        /// frame's source; a frame that gets no answer keeps its tag.
+        /// frame's source; a frame that gets no answer through a proxy is asked for once more
+        /// directly, and one that gets no answer directly either keeps its tag.
         /// </summary>
         public string RemoveFrames(string html, ref CookieCollection cookies, string referer, ref byte[] postData, ref Encoding encoding, bool useProxy)
         {
@@ -131,9 +132,19 @@ namespace GrabberInterfaces
             string result = frameTag.Replace(html, delegate(Match frame)
             {
                 byte[] noPostData = null;
+                Uri source = new Uri(page, HttpUtility.HtmlDecode(frame.Groups[1].Value));
                 try
                 {
-                    return getHTML(new Uri(page, HttpUtility.HtmlDecode(frame.Groups[1].Value)), ref frameCookies, referer, ref noPostData, ref frameEncoding, useProxy);
+                    return getHTML(source, ref frameCookies, referer, ref noPostData, ref frameEncoding, useProxy);
+                }
+                catch (NoResponseException)
+                {
+                    if (!useProxy)
+                        return frame.Value;
+                }
+                try
+                {
+                    return getHTML(source, ref frameCookies, referer, ref noPostData, ref frameEncoding, false);
                 }
                 catch (NoResponseException)
                 {
