@@ -14,11 +14,12 @@ Public Class DatabaseTableProviderTests
     Implements IDisposable
 
     Private ReadOnly file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".db")
+    Private ReadOnly db As Database
     Private ReadOnly provider As DatabaseTableProvider
 
     Public Sub New()
         Dim factory As DbProviderFactory = DbProviderFactories.GetFactory("Mono.Data.Sqlite")
-        Dim db As New Database("Data Source=" & file, factory)
+        db = New Database("Data Source=" & file, factory)
         Using connection As DbConnection = db.CreateConnection()
             connection.Open()
             Dim command As DbCommand = connection.CreateCommand()
@@ -37,12 +38,17 @@ Public Class DatabaseTableProviderTests
             Next
             command.Transaction.Commit()
         End Using
-        provider = New DatabaseTableProvider(db, "Firm", New String() {"Id"}, New TableProviderPropertyDescriptor() {
+        provider = NewProvider()
+    End Sub
+
+    Private Function NewProvider() As DatabaseTableProvider
+        Dim result As New DatabaseTableProvider(db, "Firm", New String() {"Id"}, New TableProviderPropertyDescriptor() {
             New TableProviderPropertyDescriptor("", 0, 0, "Id", GetType(Integer), True),
             New TableProviderPropertyDescriptor("", 0, 1, "Name", GetType(String), True),
             New TableProviderPropertyDescriptor("FirmDetail", 0, 2, "Country", GetType(String), True)})
-        provider.CacheChangeSize = 50
-    End Sub
+        result.CacheChangeSize = 50
+        Return result
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         provider.Dispose()
@@ -79,6 +85,24 @@ Public Class DatabaseTableProviderTests
         Assert.True(cached.Rows.Count <= 60)
         ' Trimmed rows are fetched again when asked for.
         Assert.Equal("Firm 0", CType(provider.Item(0), DBTableProviderItem)(1))
+    End Sub
+
+    <Fact>
+    Public Sub RowsAreReadWhileTheCacheIsCleaned()
+        ' New providers, whose first blocks are read while their cleaning pass runs every
+        ' millisecond.
+        For round As Integer = 1 To 30
+            Dim reader As DatabaseTableProvider = NewProvider()
+            reader.CacheMaximumSize = 60
+            reader.CacheRefreshIntervalInMiliSeconds = 1
+            Try
+                For index As Integer = 0 To 299
+                    Assert.Equal("Firm " & index, CType(reader.Item(index), DBTableProviderItem).values(1))
+                Next
+            Finally
+                reader.Dispose()
+            End Try
+        Next
     End Sub
 
     <Fact>

@@ -703,8 +703,11 @@ Public Class DatabaseTableProvider
                     table.EndLoadData()
                     Monitor.Exit(cache)
                 End If
-                ' Deleted rows leave the table only when AcceptChanges runs.
+                ' Deleted rows leave the table only when AcceptChanges runs. It holds the cache
+                ' lock, as the reads and fills of the table do.
+                Monitor.Enter(cache)
                 table.AcceptChanges()
+                Monitor.Exit(cache)
                 table = Nothing
             End If
             ' The interval is read on every pass, so a new value applies from the next pass.
