@@ -68,6 +68,47 @@ Public Class DatabaseTableProviderTests
         Assert.Equal(1, provider.cache.Tables("FirmDetail").Rows.Count)
         Assert.Equal("Firm 10", provider.GetItemProperties(Nothing)(1).GetValue(provider.Item(10)))
         Assert.Equal(100, cached.Rows.Count)
+        ' The provider is read-only: Clear deletes nothing, and the table is still counted.
+        provider.Clear()
+        Assert.Equal(300, provider.Count)
+    End Sub
+
+    <Fact>
+    Public Sub APositionPastTheEndIsEmptyAndAFailedFetchIsReported()
+        Assert.Equal(DBNull.Value, CType(provider.Item(300), DBTableProviderItem)(1))
+        ' The empty row keeps its position when the next block is fetched.
+        Assert.Equal("Firm 0", CType(provider.Item(0), DBTableProviderItem)(1))
+        Dim missing As New DatabaseTableProvider(db, "Missing", New String() {"Id"}, New TableProviderPropertyDescriptor() {
+            New TableProviderPropertyDescriptor("", 0, 0, "Id", GetType(Integer), True)})
+        Dim thrown As Exception = Nothing
+        Try
+            Dim value As Object = CType(missing.Item(0), DBTableProviderItem)(0)
+        Catch ex As Exception
+            thrown = ex
+        Finally
+            missing.Dispose()
+        End Try
+        Assert.IsAssignableFrom(Of DbException)(thrown)
+    End Sub
+
+    <Fact>
+    Public Sub ParentRowsAreFoundByALongKey()
+        Using connection As DbConnection = db.CreateConnection()
+            connection.Open()
+            Dim command As DbCommand = connection.CreateCommand()
+            command.CommandText = "CREATE TABLE Shop (Id BIGINT PRIMARY KEY, Name TEXT); CREATE TABLE ShopDetail (Id BIGINT PRIMARY KEY, Country TEXT);" &
+                " INSERT INTO Shop VALUES (5000000001, 'Corner Shop'), (5000000002, 'Bay Mart'); INSERT INTO ShopDetail VALUES (5000000001, 'CA'), (5000000002, 'US')"
+            command.ExecuteNonQuery()
+        End Using
+        Dim shops As New DatabaseTableProvider(db, "Shop", New String() {"Id"}, New TableProviderPropertyDescriptor() {
+            New TableProviderPropertyDescriptor("", 0, 0, "Id", GetType(Long), True),
+            New TableProviderPropertyDescriptor("", 0, 1, "Name", GetType(String), True),
+            New TableProviderPropertyDescriptor("ShopDetail", 0, 2, "Country", GetType(String), True)})
+        Try
+            Assert.Equal(New Object() {5000000002L, "Bay Mart", "US"}, CType(shops.Item(1), DBTableProviderItem).values)
+        Finally
+            shops.Dispose()
+        End Try
     End Sub
 
     <Fact>
@@ -108,7 +149,7 @@ Public Class DatabaseTableProviderTests
     <Fact>
     Public Sub ABoundGridShowsTheRows()
         Using form As New Form(), grid As New DataGridView()
-            grid.AllowUserToAddRows = False
+            ' The provider is read-only, so the grid offers no new row.
             form.Controls.Add(grid)
             grid.DataSource = provider
             form.Show()

@@ -77,6 +77,12 @@ Public Class DatasetTableProviderTests
         Assert.Equal(3, items.Count)
         Assert.Equal("FR", items(1)(3))
         Assert.Equal(DBNull.Value, items(2)(3))
+        ' CopyTo fills the array from the given index on.
+        Dim copies(3) As Object
+        provider.CopyTo(copies, 1)
+        Assert.Null(copies(0))
+        Assert.Equal(New Object() {"Acme", "555-0100", "Boston", "US"}, copies(1))
+        Assert.Equal(DBNull.Value, CType(copies(3), Object())(3))
     End Sub
 
     <Fact>
@@ -90,12 +96,15 @@ Public Class DatasetTableProviderTests
 
     <Fact>
     Public Sub FindsRowsByTheirPrimaryValues()
+        firms.Rows.Add(DBNull.Value, "555-0111", "Boston")
         Dim globex As Object() = {"Globex", "555-0199", "Lyon", "anything"}
         Assert.True(provider.Contains(globex))
         Assert.Equal(1, provider.IndexOf(globex))
         Assert.Equal(1, provider.IndexOf(CType(provider.Item(1), DSTableProviderItem)))
         Assert.False(provider.Contains(New Object() {"Globex", "555-0000", "Lyon", "FR"}))
         Assert.Equal(-1, provider.IndexOf(New Object() {"It's", "", "", ""}))
+        ' A null field matches a null value only.
+        Assert.Equal(2, provider.IndexOf(New Object() {DBNull.Value, "555-0111", "Boston", ""}))
         Dim phone As PropertyDescriptor = provider.GetItemProperties(Nothing)(1)
         Assert.Equal(1, CType(provider, IBindingList).Find(phone, "555-0199"))
         Assert.Equal(-1, CType(provider, IBindingList).Find(phone, "none"))
@@ -124,10 +133,24 @@ Public Class DatasetTableProviderTests
         provider.Sort = "Missing"
         Assert.Equal("Name DESC", provider.Sort)
         Assert.Equal(2, sorts)
+        ' A column name may hold the letters of ASC or DESC.
+        Dim notes As New DataTable()
+        notes.Columns.Add("DESCRIPTION")
+        notes.Rows.Add("b")
+        notes.Rows.Add("c")
+        notes.Rows.Add("a")
+        Using byDescription As New DatasetTableProvider(notes, False)
+            byDescription.AddSchemaItem(0, "DESCRIPTION", GetType(String))
+            byDescription.Sort = "DESCRIPTION DESC"
+            Assert.Equal("c", CType(byDescription.Item(0), DSTableProviderItem)(0))
+        End Using
     End Sub
 
     <Fact>
     Public Sub RemovingRowsRaisesListChanged()
+        ' Values that match no row remove nothing.
+        provider.Remove(New Object() {"Nobody", "", "", ""})
+        Assert.Equal(2, provider.Count)
         provider.Remove(provider.Item(0))
         provider.RemoveAt(5)
         provider.Remove(New Object() {"Globex", "555-0199", "Lyon", "FR"})
@@ -168,6 +191,12 @@ Public Class DatasetTableProviderTests
         Using listening As New DatasetTableProvider(firms)
             AddHandler listening.ListChanged, Sub(sender, e) seen += 1
             firms.Rows.Add("Initech", "555-0142", "Lyon")
+            Assert.True(seen > 0)
+            ' A new column gives a new view 20 ms later, whose changes are passed on as well.
+            firms.Columns.Add("Email")
+            Thread.Sleep(500)
+            seen = 0
+            firms.Rows.Add("Vandelay", "555-0124", "Boston")
             Assert.True(seen > 0)
             seen = 0
         End Using

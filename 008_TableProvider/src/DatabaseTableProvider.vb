@@ -53,7 +53,7 @@ Public Class DBTableRow
         Dim fieldstring As String
         Dim column As System.Data.DataColumn
         ' A null key value means there is no parent, so Nothing is returned. Key columns of
-        ' types other than those listed add no condition.
+        ' other types than text, numbers and GUIDs add no condition.
         For Each field In CType(parentObject.GetSchema, DBTableProviderShema).PrimaryKey
             If row.IsNull(field) Then
                 Return Nothing
@@ -62,12 +62,13 @@ Public Class DBTableRow
             ' key, so that its index and the filter below compare alike.
             If parentObject.cache.Tables(TableName).Rows.Count = 0 Then parentObject.cache.Tables(TableName).Columns(field).DataType = row.Table.Columns(field).DataType
             Select Case row.Table.Columns(field).DataType.Name
-                Case "String"
+                Case "String", "Guid"
                     ' Single quotes are doubled so the value stays inside the literal. For
                     ' example, it's becomes 'it''s'.
                     filter = filter & field & "='" & row.Item(field).ToString.Replace("'", "''") & "' AND "
-                Case "Integer", "Int32", "Double"
-                    filter = filter & field & "=" & row.Item(field).ToString & " AND "
+                Case "Integer", "Int16", "Int32", "Int64", "Byte", "Decimal", "Single", "Double"
+                    ' Numbers are written with the invariant decimal point, as both syntaxes read them.
+                    filter = filter & field & "=" & Convert.ToString(row.Item(field), Globalization.CultureInfo.InvariantCulture) & " AND "
             End Select
         Next
         ' Removes the trailing " AND " (5 characters), so "A=1 AND B='x' AND " becomes "A=1
@@ -351,7 +352,8 @@ Public Class DatabaseTableProvider
     '       Clear()
     Public Sub Clear() Implements System.Collections.IList.Clear
         Monitor.Enter(adapter)
-        adapter.DeleteCommand.ExecuteNonQuery()
+        ' The provider is read-only and sets no delete command, so then nothing is deleted.
+        If Not adapter.DeleteCommand Is Nothing Then adapter.DeleteCommand.ExecuteNonQuery()
         Monitor.Exit(adapter)
     End Sub 'Clear
     '       Contains(Object)
@@ -377,7 +379,7 @@ Public Class DatabaseTableProvider
     '       getReadOnly()
     Public ReadOnly Property IsReadOnly() As Boolean Implements System.Collections.IList.IsReadOnly
         Get
-            Return False
+            Return True
         End Get
     End Property
 #End Region
@@ -735,8 +737,9 @@ Public Class DatabaseTableProvider
             ' so a fetch costs more the further down the table it begins.
             adapter.Fill(cache, start, CacheChangeSize, schema.PrimaryTableName)
         Catch ex As Exception
+            ' A failed fetch reaches the caller, which has no rows to read.
             Monitor.Exit(cache)
-            Exit Sub
+            Throw
         Finally
             Monitor.Exit(adapter)
         End Try
@@ -837,8 +840,11 @@ Public Class DatabaseTableProvider
                 myRow = rows(0)
             Else
                 ' If the block still lacks this position, for example past the end of the
-                ' table, an empty row is added and returned instead of throwing.
+                ' table, an empty row is added and returned instead of throwing. It is tagged
+                ' with its position and time, so later fills and cleaning passes take it as read.
                 myRow = table.NewRow
+                myRow.Item(IndexColumnName) = index
+                myRow.Item(TimeStampColumnName) = Now
                 table.Rows.Add(myRow)
             End If
         End If

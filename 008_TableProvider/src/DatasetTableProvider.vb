@@ -22,34 +22,37 @@ Public Class DatasetTableProvider
         ' The lock is the same one Add and Remove use, which keeps the view from changing while
         ' rows are copied.
         System.Threading.Monitor.Enter(SyncRoot)
-        Dim row As DataRow
-        Dim i As Integer
-        Dim values As System.Array
-        Dim j As Integer
-        Dim descriptor As TableProviderPropertyDescriptor
-        Dim parentRow As Object
-        For i = 0 To primaryView.Count - 1
-            row = primaryView(i).Row
-            values = System.Array.CreateInstance(GetType(Object), count)
-            For j = 0 To props.Length - 1
-                descriptor = props(j)
-                If descriptor.Table_RelationName = String.Empty Then
-                    values(j) = row(descriptor.FieldIndex)
-                Else
-                    parentRow = row.GetParentRow(descriptor.Table_RelationName)
-                    If parentRow Is Nothing Then
-                        ' A row without a parent row yields DBNull for every parent-table column.
-                        values(j) = DBNull.Value
+        Try
+            Dim row As DataRow
+            Dim i As Integer
+            Dim values As System.Array
+            Dim j As Integer
+            Dim descriptor As TableProviderPropertyDescriptor
+            Dim parentRow As Object
+            For i = 0 To primaryView.Count - 1
+                row = primaryView(i).Row
+                values = System.Array.CreateInstance(GetType(Object), count)
+                For j = 0 To props.Length - 1
+                    descriptor = props(j)
+                    If descriptor.Table_RelationName = String.Empty Then
+                        values(j) = row(descriptor.FieldIndex)
                     Else
-                        values(j) = CType(parentRow, DataRow)(descriptor.FieldIndex)
+                        parentRow = row.GetParentRow(descriptor.Table_RelationName)
+                        If parentRow Is Nothing Then
+                            ' A row without a parent row yields DBNull for every parent-table column.
+                            values(j) = DBNull.Value
+                        Else
+                            values(j) = CType(parentRow, DataRow)(descriptor.FieldIndex)
+                        End If
                     End If
-                End If
+                Next
+                ' Each element is an object array in schema order, put at index plus the row's
+                ' position in the view.
+                array(index + i) = values
             Next
-            ' Each element is an object array in schema order, and its slot matches the row's
-            ' position in the view.
-            array(i) = values
-        Next
-        System.Threading.Monitor.Exit(SyncRoot)
+        Finally
+            System.Threading.Monitor.Exit(SyncRoot)
+        End Try
     End Sub
 
     Public ReadOnly Property Count() As Integer Implements System.Collections.ICollection.Count
@@ -126,9 +129,8 @@ Public Class DatasetTableProvider
 
         SyncLock SyncRoot
             primaryTable.Rows.Add(dr)
-            ' The reported index is always the last position in the view, whatever sort or filter
-            ' is active.
-            index = primaryView.Count - 1
+            ' The reported index is the row's position in the view, under any sort or filter.
+            index = FindRow(dr)
         End SyncLock
 
         If Not _freezeRefreshEvents Then
@@ -207,8 +209,8 @@ Public Class DatasetTableProvider
                 Dim descriptor As TableProviderPropertyDescriptor = props(j)
                 If descriptor.Table_RelationName = String.Empty Then
                     ' The comparison is late-bound, uses only primary-table columns, and returns
-                    ' the first match in view order.
-                    If dr(descriptor.FieldIndex) <> values(j) Then
+                    ' the first match in view order. A null field matches only a null value.
+                    If IsDBNull(dr(descriptor.FieldIndex)) <> IsDBNull(values(j)) OrElse Not IsDBNull(values(j)) AndAlso dr(descriptor.FieldIndex) <> values(j) Then
                         match = False
                         Exit For
                     End If
@@ -352,8 +354,9 @@ Public Class DatasetTableProvider
             End If
         Else
             ' The row is found by its primary-table values only. The first matching row in view
-            ' order is removed.
+            ' order is removed, and nothing when no row matches.
             index = IndexOf(value)
+            If index < 0 Then Exit Sub
             row = primaryView(index).Row
             If row.RowState = DataRowState.Deleted OrElse row.RowState = DataRowState.Detached Then Exit Sub 'Row is already deleted/not in table
 
@@ -444,6 +447,7 @@ Public Class DatasetTableProvider
                 ' its old value.
                 Me.primaryView = New DataView(Me.primaryTable)
                 Me.primaryView.RowStateFilter = DataViewRowState.CurrentRows
+                If _rethrowDataTableEvents Then AddHandler Me.primaryView.ListChanged, AddressOf primaryView_ListChanged
             End SyncLock
 
             ' This Reset is raised from the timer's Elapsed handler, which System.Timers.Timer
@@ -530,7 +534,8 @@ Public Class DatasetTableProvider
         SyncLock SyncRoot
             For n As Integer = 0 To primaryView.Count - 1
                 Dim dr As DataRowView = primaryView(n)
-                If dr.Item(CType([property], TableProviderPropertyDescriptor).FieldIndex) = key Then
+                ' A row with a null in the field is passed over.
+                If Not IsDBNull(dr.Item(CType([property], TableProviderPropertyDescriptor).FieldIndex)) AndAlso dr.Item(CType([property], TableProviderPropertyDescriptor).FieldIndex) = key Then
                     i = n
                     Exit For
                 End If
@@ -585,9 +590,8 @@ Public Class DatasetTableProvider
 
     Private ReadOnly Property SortDirection() As System.ComponentModel.ListSortDirection Implements System.ComponentModel.IBindingList.SortDirection
         Get
-            ' Descending order is detected by the text DESC appearing after the first character,
-            ' which matches the " DESC" suffix that ApplySort writes.
-            If Me.primaryView.Sort.IndexOf("DESC") > 0 Then
+            ' Descending order is detected by the " DESC" suffix that ApplySort writes.
+            If Me.primaryView.Sort.EndsWith(" DESC") Then
                 Return System.ComponentModel.ListSortDirection.Descending
             Else
                 Return System.ComponentModel.ListSortDirection.Ascending
@@ -740,8 +744,8 @@ Public Class DatasetTableProvider
                 'Intento buscar dentro de las columnas
                 'usado antes de setear sortColumn
                 Dim str As String = Value
-                str = str.Replace("ASC", "")
-                str = str.Replace("DESC", "")
+                ' Only a trailing ASC or DESC is the direction; a column name may hold those letters.
+                str = System.Text.RegularExpressions.Regex.Replace(str, "\s(ASC|DESC)\s*$", "")
                 str = Trim(str)
                 Dim props As TableProviderPropertyDescriptor() = schema.ToArray
                 ' Only a single-column expression can match. "Name DESC" is reduced to "Name" and
