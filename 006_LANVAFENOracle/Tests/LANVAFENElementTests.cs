@@ -27,6 +27,12 @@ namespace LANVAFENOracle.Tests
             Assert.Equal(4, rows.Length);
             Assert.Contains("Drain Experts", rows[3]);
             Assert.Empty(page.getNodeInnerHtmlArray("TABLE/TR[4]"));
+            // A list of elements takes one at any position.
+            LANVAFENElementBase cells = new LANVAFENElementBase();
+            cells.Add(cell);
+            cells.Insert(0, cell.Parent);
+            Assert.Same(cell.Parent, cells[0]);
+            Assert.Equal(1, cells.IndexOf(cell));
         }
 
         [Fact]
@@ -47,7 +53,8 @@ namespace LANVAFENOracle.Tests
             Assert.Equal("Call now for a quote", paragraph.Slice(0));
             LANVAFENElement row = page.getNode("TABLE/TR[1]");
             Assert.Equal("40 Elm Street, Boston MA 02111(617) 555-0142office@bolt.example", row.CatScan(1));
-            Assert.Equal(row.CatScan(1), row.Slice(1));
+            // Slice takes the whole text of the children, the linked name too.
+            Assert.Equal("Bolt & Sons40 Elm Street, Boston MA 02111(617) 555-0142office@bolt.example", row.Slice(1));
         }
 
         [Fact]

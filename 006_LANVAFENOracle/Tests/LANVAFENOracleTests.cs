@@ -30,6 +30,8 @@ namespace LANVAFENOracle.Tests
             Assert.Equal(1, oracle.InfoArea.FindMostPossibleLayerIndex());
             LANVAFENOracleTreeTable table = oracle.GetOracleTreeTable();
             Assert.Equal(0, table.CurrentLayerIndex);
+            // Made from the information area alone, a table starts on its most probable layer.
+            Assert.Equal(1, new LANVAFENOracleTreeTable(oracle.InfoArea).CurrentLayerIndex);
             table.GoUp();
             Assert.Equal(new[] { "Column:TD[0]", "Column:TD[1]", "Column:TD[2]", "Column:TD[3]" }, table.GetItemProperties(null).Cast<PropertyDescriptor>().Select(c => c.DisplayName));
             string[][] rows = Rows(table);
@@ -74,6 +76,12 @@ namespace LANVAFENOracle.Tests
             table.SetCurrentLayerIndex(1);
             Assert.Equal(">TD[0]/A[0]:href", table.GetSchema().ToArray()[1].DisplayName);
             Assert.Equal(new[] { "Pipe Masters", "http://pipe.example/", "7 Oak Avenue, Boston MA 02112", "(617) 555-0199", "mail@pipe.example" }, Rows(table)[2]);
+            // An image has no text; its attributes are collected all the same.
+            Collectables images = new Collectables();
+            images.Add(new Collectable("IMG", new[] { "src" }));
+            LANVAFENOracleTreeTable logos = new LANVAFENOracle("<table><tr><td><img src=\"acme.png\"></td><td>Acme</td></tr><tr><td><img src=\"bolt.png\"></td><td>Bolt</td></tr></table>", "TABLE/TR/TD", cultures.english).GetOracleTreeTable(images);
+            logos.SetCurrentLayerIndex(1);
+            Assert.Equal(new[] { "bolt.png", "Bolt" }, Rows(logos)[1]);
         }
 
         [Fact]

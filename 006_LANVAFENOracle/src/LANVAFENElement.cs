@@ -203,7 +203,7 @@ namespace LANVAFENOracle
 			{
 				string s = string.Empty;
 				foreach (LANVAFENElement nextNode in _childNodes)
-					s += nextNode.CatScan(depth - 1);
+					s += nextNode.Slice(depth - 1);
 				return s;
 			}
 			return _msElement.innerText;

@@ -879,7 +879,7 @@ namespace LANVAFENOracle
 
 		/// <summary>
 		/// The base constructor calls GenerateSchema before _collectables is set. The override
-		/// skips that call, and the call here builds the real schema.
+		/// only records the layer that call gives, and the call here builds the real schema on it.
 		/// </summary>
 		public LANVAFENOracleTreeTable(LANVAFENOracleElement source)
 			: base(source)
@@ -941,7 +941,7 @@ namespace LANVAFENOracle
 		protected internal override void GenerateSchema(int cascadeIndex)
 		{
 			// This is null while the base constructor runs, and the guard defers building until
-			// the derived constructor assigns collectables.
+			// the derived constructor assigns collectables; until then only the layer is kept.
 			if(_collectables != null)
 			{
 				// currentCascadeIndex was already set by the base constructor, so a null
@@ -975,6 +975,8 @@ namespace LANVAFENOracle
 					CascadeIndexChanged(this, new EventArgs());
 				}
 			}
+			else
+				this.currentCascadeIndex = cascadeIndex;
 		}
 
 		/// <summary>
@@ -1039,8 +1041,9 @@ namespace LANVAFENOracle
 		}
 
 		/// <summary>
-		/// Records the text of each leaf that has text. For tags listed in the collectables, it
-		/// also records every non-empty attribute, using the path plus ":" plus the attribute name.
+		/// Records the text of each leaf that has text. For leaves of tags listed in the
+		/// collectables, with text or without, it also records every non-empty attribute, using
+		/// the path plus ":" plus the attribute name.
 		/// </summary>
 		public void collectFinetunes(string parentAbsolutePath, string parentRelativePath, LANVAFENElement elem)
 		{
@@ -1049,16 +1052,16 @@ namespace LANVAFENOracle
 				if(LANVAFENUtil.HasText(elem.innerText, false))
 				{
 					AddToFinetunes(LANVAFENUtil.GetText(elem.innerText, false), parentAbsolutePath, parentRelativePath, LANVAFENUtil.genLANVAFENElementPath(elem));
-					// Check attributes
-					Collectable c = _collectables.Get(elem.TagName);
-					if(c != null)
+				}
+				// Check attributes, also of a tag without text such as an image
+				Collectable c = _collectables.Get(elem.TagName);
+				if(c != null)
+				{
+					foreach(string attribute in c.Attributes)
 					{
-						foreach(string attribute in c.Attributes)
-						{
-							object elemValue = elem.IEElement.getAttribute(attribute, 3);
-							if(elemValue != null && (string)elemValue != string.Empty)
-								AddToFinetunes((string)elemValue, parentAbsolutePath, parentRelativePath, LANVAFENUtil.genLANVAFENElementPath(elem) + ":" + attribute);
-						}
+						object elemValue = elem.IEElement.getAttribute(attribute, 3);
+						if(elemValue != null && (string)elemValue != string.Empty)
+							AddToFinetunes((string)elemValue, parentAbsolutePath, parentRelativePath, LANVAFENUtil.genLANVAFENElementPath(elem) + ":" + attribute);
 					}
 				}
 			}
@@ -1189,12 +1192,12 @@ namespace LANVAFENOracle
 			return List.Add(value);
 		}
 
-		public int IndexOf(string value)
+		public int IndexOf(LANVAFENElement value)
 		{
 			return List.IndexOf(value);
 		}
 
-		public void Insert(int index, string value)
+		public void Insert(int index, LANVAFENElement value)
 		{
             List.Insert(index, value);
 		}

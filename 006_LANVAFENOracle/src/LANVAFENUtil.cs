@@ -1,6 +1,7 @@
 using System;
 using System.Web;
 using System.Text.RegularExpressions;
+using System.Collections;
 using System.Collections.Specialized;
 using System.Drawing;
 
@@ -13,7 +14,7 @@ namespace LANVAFENOracle
         public const string TableBodyTagName = "TBODY";
         public const string RowTagName = "TR";
         public static Font DefaultFont = new Font("Arial", 8);
-        private static StringDictionary _cache = new StringDictionary();
+        private static Hashtable _cache = new Hashtable();
                 
 		/// <summary>
 		/// Scores one element by the total number of pattern matches in its text; an element with
@@ -341,15 +342,15 @@ namespace LANVAFENOracle
 
         public static string StripComments (string strHTML)
         {
-            Regex tags = new Regex("<!--[^>]+-->", RegexOptions.Compiled);
+            Regex tags = new Regex("<!--[\\s\\S]*?-->", RegexOptions.Compiled);
             return tags.Replace(strHTML, "");
         }
 
         public static string StripScripts (string strHTML)
         {
-            // The script/style pattern is greedy across lines, so two blocks and the content
-            // between them are removed together.
-            Regex tags = new Regex("<(s(?:cript|tyle))[^>]*>(.*\\n)*.*</\\1>", RegexOptions.Compiled | RegexOptions.IgnoreCase);
+            // The script/style pattern is lazy across lines, so each block ends at its own closing
+            // tag and the content between two blocks stays.
+            Regex tags = new Regex("<(s(?:cript|tyle))[^>]*>(.*\\n)*?.*?</\\1>", RegexOptions.Compiled | RegexOptions.IgnoreCase);
             return tags.Replace(strHTML, "");
         }
 
@@ -377,10 +378,11 @@ namespace LANVAFENOracle
         }
 
         /// <summary>
-        /// Results are memoized per input string in a dictionary that only grows. The "*" prefix
-        /// keeps stripped and unstripped results for the same HTML under separate keys.
+        /// Results are memoized per input string, letter case included, in a table that only
+        /// grows. The "*" prefix keeps stripped and unstripped results for the same HTML under
+        /// separate keys.
         /// </summary>
-        public static string GetText (string strHTML, StringDictionary cache, bool StripTagsScriptsAndComments)
+        public static string GetText (string strHTML, Hashtable cache, bool StripTagsScriptsAndComments)
         {
             string cacheKey;
             if (StripTagsScriptsAndComments)
@@ -390,7 +392,7 @@ namespace LANVAFENOracle
             // The lookup and the store are not in one lock, so two threads can compute the same
             // key; the later one stores the same result again.
             if (cache.ContainsKey (cacheKey))
-                return cache [cacheKey];
+                return (string)cache [cacheKey];
             string result;
             if (StripTagsScriptsAndComments)
                 result = MultiRowTrim (HttpUtility.HtmlDecode (StripWhiteSpace(StripTags(StripScripts(StripComments(strHTML)), " "), " ")));

@@ -7,7 +7,7 @@ namespace LANVAFENOracle.Patterns
 	/// </summary>
 	public class EmailPattern : IHTMPattern
 	{
-		private static Regex re=new Regex(@"[\w]([\w-]|\.(?! \.+?))*[\w]@[\w]([\w-]|\.(?!\.+?))*[\w]\.(?!\.+?)[a-zA-Z]([\w-]|\.(?!\.+?))*[a-zA-Z]",RegexOptions.Compiled|RegexOptions.IgnoreCase|RegexOptions.Multiline);
+		private static Regex re=new Regex(@"[\w]([\w-]|\.(?!\.+?))*[\w]@[\w]([\w-]|\.(?!\.+?))*[\w]\.(?!\.+?)[a-zA-Z]([\w-]|\.(?!\.+?))*[a-zA-Z]",RegexOptions.Compiled|RegexOptions.IgnoreCase|RegexOptions.Multiline);
 
 		public string Search(string txt)
 		{
@@ -16,9 +16,8 @@ namespace LANVAFENOracle.Patterns
 
 		public string[] Scan(string txt)
 		{
-			// A single Match carries only itself as its capture, so the array holds at most one
-			// element, and none when nothing matches.
-			CaptureCollection cc= re.Match(txt).Captures;
+			// Every match in the text, none when nothing matches.
+			MatchCollection cc= re.Matches(txt);
 			string[] ris= new string[cc.Count];
 			for(int t=0; t<cc.Count;t++)
 			{
@@ -29,8 +28,8 @@ namespace LANVAFENOracle.Patterns
 
 		public int Count(string txt)
 		{
-			// This is the character length of the first match, 0 when nothing matches.
-			return re.Match(txt).Length;
+			// The number of matches, 0 when nothing matches.
+			return re.Matches(txt).Count;
 		}
 
 		public bool Contains(string txt)

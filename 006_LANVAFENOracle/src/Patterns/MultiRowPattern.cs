@@ -17,7 +17,7 @@ namespace LANVAFENOracle.Patterns
 
 		public string[] Scan(string txt)
 		{
-			CaptureCollection cc= re.Match(txt).Captures;
+			MatchCollection cc= re.Matches(txt);
 			string[] ris= new string[cc.Count];
 			for(int t=0; t<cc.Count;t++)
 			{
@@ -28,8 +28,8 @@ namespace LANVAFENOracle.Patterns
 
 		public int Count(string txt)
 		{
-			// This is the length of the first line, not the number of lines.
-			return re.Match(txt).Length;
+			// The number of lines that hold a character.
+			return re.Matches(txt).Count;
 		}
 
 		public bool Contains(string txt)

@@ -18,9 +18,8 @@ namespace LANVAFENOracle.Patterns
 
 		public string[] Scan(string txt)
 		{
-			// A single Match carries only itself as its capture, so the array holds at most one
-			// element.
-			CaptureCollection cc= re.Match(txt).Captures;
+			// Every match in the text.
+			MatchCollection cc= re.Matches(txt);
 			string[] ris= new string[cc.Count];
 			for(int t=0; t<cc.Count;t++)
 			{
@@ -31,7 +30,7 @@ namespace LANVAFENOracle.Patterns
 
 		public int Count(string txt)
 		{
-			return re.Match(txt).Length;
+			return re.Matches(txt).Count;
 		}
 
 		public bool Contains(string txt)
