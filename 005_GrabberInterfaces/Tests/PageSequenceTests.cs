@@ -59,7 +59,7 @@ namespace GrabberInterfaces.Tests
             Assert.False(grab.ExpectsMorePages);
             // The average is halved in with each page from the top: (2 + 2) / 2, then (2 + 4) / 2.
             Assert.Equal(3, grab.GetAveragePageLength(0));
-            Assert.Equal(0, grab.GetAveragePageLength(1));
+            Assert.Equal(2, grab.GetAveragePageLength(1));
             grab.Clear();
             Assert.Equal(0, sequence.Count);
             Assert.Null(grab.LastSequence);

@@ -174,14 +174,22 @@ namespace GrabberInterfaces
 
         /// <summary>
         /// Dispose makes the monitor loop end. The OCR temp folder and everything in it is deleted
-        /// when the object is finalized, unless another scriptlet of the site already deleted it.
+        /// when the object is finalized, unless another scriptlet of the site already deleted it
+        /// or still has a file in it open.
         /// </summary>
         ~PluginBase()
         {
             Dispose();
             if (tmpFolderOCR != null && tmpFolderOCR != string.Empty && Directory.Exists(tmpFolderOCR))
             {
-                Directory.Delete(tmpFolderOCR, true);
+                try
+                {
+                    Directory.Delete(tmpFolderOCR, true);
+                }
+                catch (IOException)
+                {
+                    // A file still open in it keeps the folder, which the site's next grab uses again.
+                }
             }        
         }
 

@@ -67,8 +67,8 @@ namespace GrabberInterfaces.LANVAFENPageSequence
             if (sampledepth > LastSequence.RowsCount)
                 sampledepth = LastSequence.RowsCount;
 
-            // A depth of 1 or less returns 0.
-            if (sampledepth > 1)
+            // A depth of 1 gives the length of the first page's data, and an empty sequence 0.
+            if (sampledepth > 0)
             {
                 System.Collections.IEnumerator en = LastSequence.GetEnumerator();
                 if (en.MoveNext())
