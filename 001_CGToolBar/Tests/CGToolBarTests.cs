@@ -110,6 +110,11 @@ namespace CGToolBar.Tests
             for (int i = 0; i < 100 && !File.Exists(log); i++)
                 Thread.Sleep(100);
             Assert.Equal("ContentGrabber started with: /t", File.ReadAllText(log).Trim());
+
+            // A page that is not an HTML document is reported.
+            band.Explorer.Document = "plain text";
+            List<string> dialogs = DialogsClosedWhile(delegate { GrabButton.PerformClick(); });
+            Assert.Contains("cast", Assert.Single(dialogs));
         }
 
         [Fact]
@@ -120,7 +125,10 @@ namespace CGToolBar.Tests
             raise.Invoke(GrabButton, new object[] { EventArgs.Empty });
             Assert.Equal(1, GrabButton.ImageIndex);
             Assert.Equal(System.Drawing.Color.Black, GrabButton.ForeColor);
-            Assert.Equal("Parse page content into column-wize format", TooltipOf(GrabButton));
+            Assert.Equal("Parse page content into column-wize format", TooltipsOf(GrabButton)[0].GetToolTip(GrabButton));
+            // Hovering again keeps the one tooltip.
+            raise.Invoke(GrabButton, new object[] { EventArgs.Empty });
+            Assert.Single(TooltipsOf(GrabButton));
 
             typeof(Control).GetMethod("OnMouseLeave", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(GrabButton, new object[] { EventArgs.Empty });
             Assert.Equal(0, GrabButton.ImageIndex);
@@ -155,10 +163,11 @@ namespace CGToolBar.Tests
         }
 
         /// <summary>
-        /// A ToolTip listens to the control's MouseEnter, which is how the band's one is found.
+        /// A ToolTip listens to the control's MouseEnter, which is how the band's ones are found.
         /// </summary>
-        private static string TooltipOf(Control control)
+        private static List<ToolTip> TooltipsOf(Control control)
         {
+            List<ToolTip> tips = new List<ToolTip>();
             EventHandlerList events = (EventHandlerList)typeof(Component).GetProperty("Events", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(control);
             foreach (FieldInfo field in typeof(Control).GetFields(BindingFlags.NonPublic | BindingFlags.Static))
             {
@@ -169,10 +178,10 @@ namespace CGToolBar.Tests
                 {
                     ToolTip tip = handler.Target as ToolTip;
                     if (tip != null)
-                        return tip.GetToolTip(control);
+                        tips.Add(tip);
                 }
             }
-            return null;
+            return tips;
         }
     }
 }

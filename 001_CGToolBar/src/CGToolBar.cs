@@ -27,6 +27,7 @@ namespace CGToolBar
 		private string _XMLPath;
 		
 		private System.Windows.Forms.ImageList imageList1;
+		private System.Windows.Forms.ToolTip toolTip1;
 		private System.ComponentModel.IContainer components;
 
 		[System.Runtime.InteropServices.DllImport("User32.dll")]
@@ -121,6 +122,8 @@ namespace CGToolBar
 				// This function 'HandleAppException' is in the LANVAFENClassBase class
 				LANVAFENClassBase.HandleAppException(ex, "General Exception Policy" );
 				LANVAFENClassBase.ShowRichTextMessage("CGToolbar is not installed properly:\n\n"+ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error);
+				// Without the paths there are no files to set up.
+				return;
 			}
 			finally
 			{
@@ -157,7 +160,9 @@ namespace CGToolBar
 
 
 		void initTooltip(Control bindTo){
-			ToolTip toolTip1 = new ToolTip();
+			// One tooltip serves every hover, and goes with the band's components.
+			if (toolTip1 != null) return;
+			toolTip1 = new ToolTip(this.components);
 			toolTip1.AutoPopDelay = 5000;
 			toolTip1.InitialDelay = 1000;
 			toolTip1.ReshowDelay = 500;
@@ -191,10 +196,10 @@ namespace CGToolBar
 			string processName = "ContentGrabber";
 
 
-			HTMLDocumentClass doc=(HTMLDocumentClass)this.Explorer.Document;
-
 			try
 			{
+				HTMLDocumentClass doc=(HTMLDocumentClass)this.Explorer.Document;
+
 				//Save site to be used by Content Grabber
 				XmlDocument xml = new XmlDocument();
 				xml.Load(_XMLPath);
