@@ -158,9 +158,9 @@ Module Module_FileGenerators
         Dim rowArray() As String
         Try
             ' The text is split on LF and CR is then stripped, so both CRLF and LF line endings
-            ' import. A line with more fields than the table's columns throws, and the rows added
-            ' before it remain.
-            strArray = Split(str, vbLf)
+            ' import; line ends after the last line add no row. A line with more fields than the
+            ' table's columns throws, and the rows added before it remain.
+            strArray = Split(str.TrimEnd(ControlChars.Cr, ControlChars.Lf), vbLf)
             For Each rowValue In strArray
                 rowValue = Replace(rowValue, vbCr, "")
                 rowArray = Split(rowValue, fieldDelimeter)
@@ -238,13 +238,13 @@ Module Module_FileGenerators
         Dim fileStr, resultStr As String
         fileStr = GetStringFromFile()
         ' The existing file's format decides how the results are generated. The results are
-        ' appended after a CRLF, and the whole file is rewritten.
+        ' appended after a CRLF that follows the file's last line, and the whole file is rewritten.
         Select Case UCase(determineStringFormat(fileStr))
             Case "CSV"
-                resultStr = fileStr + vbCrLf + generateCSV(resTable)
+                resultStr = fileStr.TrimEnd(ControlChars.Cr, ControlChars.Lf) + vbCrLf + generateCSV(resTable)
                 saveStringToFile(resultStr, lastFileName)
             Case "TAB"
-                resultStr = fileStr + vbCrLf + generateTAB(resTable)
+                resultStr = fileStr.TrimEnd(ControlChars.Cr, ControlChars.Lf) + vbCrLf + generateTAB(resTable)
                 saveStringToFile(resultStr, lastFileName)
             Case Else
                 MsgBox("Unknown file format", MsgBoxStyle.Exclamation)
