@@ -2,7 +2,6 @@ using System;
 using System.Web;
 using System.Text.RegularExpressions;
 using System.Collections;
-using System.Collections.Specialized;
 using System.Drawing;
 
 namespace LANVAFENOracle

@@ -534,8 +534,9 @@ Public Class DatasetTableProvider
         SyncLock SyncRoot
             For n As Integer = 0 To primaryView.Count - 1
                 Dim dr As DataRowView = primaryView(n)
+                Dim value As Object = dr.Item(CType([property], TableProviderPropertyDescriptor).FieldIndex)
                 ' A row with a null in the field is passed over.
-                If Not IsDBNull(dr.Item(CType([property], TableProviderPropertyDescriptor).FieldIndex)) AndAlso dr.Item(CType([property], TableProviderPropertyDescriptor).FieldIndex) = key Then
+                If Not IsDBNull(value) AndAlso value = key Then
                     i = n
                     Exit For
                 End If
