@@ -120,7 +120,7 @@ namespace CGToolBar
 			catch(Exception ex)
 			{
 				// This function 'HandleAppException' is in the LANVAFENClassBase class
-				LANVAFENClassBase.HandleAppException(ex, "General Exception Policy" );
+				LANVAFENClassBase.HandleAppException(ex, Constants.EXC_GENERAL_POLICY);
 				LANVAFENClassBase.ShowRichTextMessage("CGToolbar is not installed properly:\n\n"+ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error);
 				// Without the paths there are no files to set up.
 				return;
@@ -153,7 +153,7 @@ namespace CGToolBar
 			catch(Exception ex)
 			{
 				// This function 'HandleAppException' is in the LANVAFENClassBase class
-				LANVAFENClassBase.HandleAppException(ex, "General Exception Policy" );
+				LANVAFENClassBase.HandleAppException(ex, Constants.EXC_GENERAL_POLICY);
 				LANVAFENClassBase.ShowRichException(ex);
 			}			
 		}
@@ -167,7 +167,7 @@ namespace CGToolBar
 			toolTip1.InitialDelay = 1000;
 			toolTip1.ReshowDelay = 500;
 			toolTip1.ShowAlways = true;
-			toolTip1.SetToolTip(this.butGrabPage, "Parse page content into column-wize format");
+			toolTip1.SetToolTip(bindTo, "Parse page content into column-wize format");
 		}
 		#endregion Init routines
 
@@ -211,14 +211,12 @@ namespace CGToolBar
 				
 
 				//Get processes
-				Process thisProcess;
 				Process [] runningProcesses = Process.GetProcessesByName(processName);
 				// Only the first matching process is brought to the front. A new instance starts
 				// only when none are running.
 				foreach(Process runningProcess in runningProcesses)
 				{
-					thisProcess = (Process)runningProcess;
-					SetForegroundWindow(thisProcess.MainWindowHandle);
+					SetForegroundWindow(runningProcess.MainWindowHandle);
 					return;
 				}
 				Process.Start(_ApplicationPath+processName+".exe", "/t");
@@ -228,7 +226,7 @@ namespace CGToolBar
 			catch(Exception ex)
 			{
 				// This function 'HandleAppException' is in the LANVAFENClassBase class
-				LANVAFENClassBase.HandleAppException(ex, "General Exception Policy" );
+				LANVAFENClassBase.HandleAppException(ex, Constants.EXC_GENERAL_POLICY);
 				LANVAFENClassBase.ShowRichException(ex);
 			}
 
