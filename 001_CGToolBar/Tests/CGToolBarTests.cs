@@ -14,7 +14,7 @@ using Xunit;
 namespace CGToolBar.Tests
 {
     /// <summary>
-    /// J1-J3: the band made in a window as IE makes it, with the install folder (holding the
+    /// The band made in a window as IE makes it, with the install folder (holding the
     /// ContentGrabber.exe stand-in) and a fresh shared folder set in the registry.
     /// </summary>
     public class CGToolBarTests : IDisposable
