@@ -255,8 +255,8 @@ Public Class AppSettings : Inherits LANVAFENClassBase
                     addSettings(name, value, saveupdates)
 
                 Else
-                    Dim parentNodeS As XmlNode = _settingsDoc.DocumentElement.SelectSingleNode(tblName & "/" & keyFldName & "[text()='" & name & "']").ParentNode
-                    parentNodeS.SelectSingleNode(valueFldName).InnerText = value
+                    Dim settingNode As XmlNode = _settingsDoc.DocumentElement.SelectSingleNode(tblName & "/" & keyFldName & "[text()='" & name & "']").ParentNode
+                    settingNode.SelectSingleNode(valueFldName).InnerText = value
 
                     If saveupdates Then Save()
                 End If
@@ -329,13 +329,13 @@ Public Class AppSettings : Inherits LANVAFENClassBase
         SyncLock _settingsDoc
             Try
                 Dim tableNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, tblName, "")
-                Dim NodeS As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, keyFldName, "")
+                Dim keyNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, keyFldName, "")
                 Dim valueNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, valueFldName, "")
 
-                NodeS.InnerText = name
+                keyNode.InnerText = name
                 valueNode.InnerText = value
 
-                tableNode.AppendChild(NodeS)
+                tableNode.AppendChild(keyNode)
                 tableNode.AppendChild(valueNode)
 
                 _settingsDoc.DocumentElement.AppendChild(tableNode)
@@ -354,16 +354,16 @@ Public Class AppSettings : Inherits LANVAFENClassBase
         SyncLock _settingsDoc
             Try
                 Dim tableNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, tblName, "")
-                Dim NodeS As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, name, "")
+                Dim rowNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, name, "")
 
-                For Each value As String In values.Keys
-                    Dim valueNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, value, "")
+                For Each key As String In values.Keys
+                    Dim valueNode As XmlNode = _settingsDoc.CreateNode(XmlNodeType.Element, key, "")
 
-                    valueNode.InnerText = values.Item(value)
-                    NodeS.AppendChild(valueNode)
+                    valueNode.InnerText = values.Item(key)
+                    rowNode.AppendChild(valueNode)
                 Next
 
-                tableNode.AppendChild(NodeS)
+                tableNode.AppendChild(rowNode)
 
                 _settingsDoc.DocumentElement.AppendChild(tableNode)
                 If saveupdates Then Save()

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Policy name that the settings code passes when it reports a caught exception.
+''' Policy name passed with a caught exception when it is reported.
 ''' </summary>
 Public Module Constants
     'Exceptions framework
