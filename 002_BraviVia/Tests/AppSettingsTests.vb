@@ -5,7 +5,7 @@ Imports BraviVia
 Imports Xunit
 
 ''' <summary>
-''' J4: AppSettings keeps every entry in Grabber.xml in the application folder. All its tests sit in
+''' AppSettings keeps every entry in Grabber.xml in the application folder. All its tests sit in
 ''' this one class because the settings are shared by the whole process.
 ''' </summary>
 Public Class AppSettingsTests

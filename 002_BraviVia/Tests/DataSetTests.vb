@@ -3,7 +3,7 @@ Imports BraviVia
 Imports Xunit
 
 ''' <summary>
-''' J6: the typed data sets keep their keys and come back whole from their XML.
+''' The typed data sets keep their keys and come back whole from their XML.
 ''' </summary>
 Public Class DataSetTests
 

@@ -5,7 +5,7 @@ Imports BraviVia
 Imports Xunit
 
 ''' <summary>
-''' J5: the shared helpers. A dialog under Xvfb waits for a click, so each test that opens one
+''' The shared helpers. A dialog under Xvfb waits for a click, so each test that opens one
 ''' closes it from another thread.
 ''' </summary>
 Public Class LANVAFENClassBaseTests
