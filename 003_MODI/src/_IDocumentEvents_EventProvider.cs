@@ -23,9 +23,9 @@ namespace MODI
 		private void Init()
 		{
 			IConnectionPoint ppCP;
-			Guid riid = new Guid(new byte[] { 99, 25, 243, 12, 77, 94, 114, 71, 174, 141, 130, 254, 90, 8, 43, 38 });
+			Guid riid = typeof(_IDocumentEvents).GUID;
 			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-			m_ConnectionPoint = (IConnectionPoint)ppCP;
+			m_ConnectionPoint = ppCP;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 

@@ -21,9 +21,9 @@ namespace MODI
 		private void Init()
 		{
 			IConnectionPoint ppCP;
-			Guid riid = new Guid(new byte[] { 34, 161, 243, 153, 143, 68, 54, 77, 130, 67, 72, 191, 227, 45, 80, 178 });
+			Guid riid = typeof(_IImageEvents).GUID;
 			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-			m_ConnectionPoint = (IConnectionPoint)ppCP;
+			m_ConnectionPoint = ppCP;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 

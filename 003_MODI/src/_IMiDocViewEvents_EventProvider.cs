@@ -34,11 +34,11 @@ namespace MODI
 		private void Init()
 		{
 			IConnectionPoint ppCP;
-			// Interface ID of the event interface this provider connects to. It must match the one
-			// the component's container exposes.
-			Guid riid = new Guid(new byte[] { 117, 183, 40, 144, 89, 236, 24, 65, 134, 42, 239, 222, 175, 89, 85, 164 });
+			// Interface ID of the event interface this provider connects to, which the component's
+			// container exposes.
+			Guid riid = typeof(_IMiDocViewEvents).GUID;
 			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-			m_ConnectionPoint = (IConnectionPoint)ppCP;
+			m_ConnectionPoint = ppCP;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 
