@@ -49,7 +49,7 @@ namespace MODI
     /// <summary>
     /// The image raises no events, so its dispinterface and event interface are empty.
     /// </summary>
-    [Guid("99F3A122-448F-4D36-8243-48BFE32D50B2"), InterfaceType((short) 2), TypeLibType((short) 0x1000), ComImport]
+    [Guid("99F3A122-448F-4D36-8243-48BFE32D50B2"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable), ComImport]
     public interface _IImageEvents
     {
     }
@@ -58,18 +58,18 @@ namespace MODI
     /// Event interfaces: the runtime hands a subscription to the provider named here, which
     /// advises a sink on the component's connection point.
     /// </summary>
-    [ComEventInterface(typeof(_IImageEvents), typeof(_IImageEvents_EventProvider)), TypeLibType((short) 0x10), ComVisible(false)]
+    [ComEventInterface(typeof(_IImageEvents), typeof(_IImageEvents_EventProvider)), TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface _IImageEvents_Event
     {
     }
 
-    [ComEventInterface(typeof(_IDocumentEvents), typeof(_IDocumentEvents_EventProvider)), TypeLibType((short) 0x10), ComVisible(false)]
+    [ComEventInterface(typeof(_IDocumentEvents), typeof(_IDocumentEvents_EventProvider)), TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface _IDocumentEvents_Event
     {
         event _IDocumentEvents_OnOCRProgressEventHandler OnOCRProgress;
     }
 
-    [ComEventInterface(typeof(_IMiDocViewEvents), typeof(_IMiDocViewEvents_EventProvider)), TypeLibType((short) 0x10), ComVisible(false)]
+    [ComEventInterface(typeof(_IMiDocViewEvents), typeof(_IMiDocViewEvents_EventProvider)), TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface _IMiDocViewEvents_Event
     {
         event _IMiDocViewEvents_FitmodeChangedEventHandler FitmodeChanged;

@@ -4,11 +4,11 @@ namespace MODI
     using System.Runtime.InteropServices;
 
     /// <summary>
-    /// Dual interface: 0x1040 sets the dispatchable and dual type-library flags, so members can be
-    /// reached through the vtable or through IDispatch by DispId. Keep member order and DispIds as
-    /// declared, because the runtime maps calls by position in the vtable.
+    /// Dual interface: members can be reached through the vtable or through IDispatch by DispId.
+    /// Keep member order and DispIds as declared, because the runtime maps calls by position in the
+    /// vtable.
     /// </summary>
-    [Guid("77096557-54CA-45C8-81C9-E70C2ABAA0FB"), TypeLibType((short) 0x1040), ComImport]
+    [Guid("77096557-54CA-45C8-81C9-E70C2ABAA0FB"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
     public interface IImages : System.Collections.IEnumerable
     {
         /// <summary>
@@ -29,7 +29,7 @@ namespace MODI
         void Remove([In, MarshalAs(UnmanagedType.IDispatch)] object Page);
     }
 
-    [TypeLibType((short) 0x1040), Guid("BC06ED64-A40C-4FB4-A660-AC6DBC752292"), ComImport]
+    [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), Guid("BC06ED64-A40C-4FB4-A660-AC6DBC752292"), ComImport]
     public interface IMiDocSearch
     {
         /// <summary>
@@ -47,7 +47,7 @@ namespace MODI
         void Search([MarshalAs(UnmanagedType.Interface)] IMiSearchCallback pSearchCallback, [MarshalAs(UnmanagedType.Interface)] ref IMiSelectableItem ppiSearchResult);
     }
 
-    [TypeLibType((short) 0x1040), Guid("F958524A-8422-4B07-B69E-199F2421ED89"), ComImport]
+    [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), Guid("F958524A-8422-4B07-B69E-199F2421ED89"), ComImport]
     public interface IMiDocView
     {
         [DispId(0x30), MethodImpl(MethodImplOptions.InternalCall)]
@@ -76,7 +76,7 @@ namespace MODI
     /// Exposes only enumeration. Its items come through the same enumerator marshaler, so they
     /// arrive as plain objects.
     /// </summary>
-    [Guid("895C88A9-8598-44CC-91C4-8010AE2475EB"), TypeLibType((short) 0x1040), ComImport]
+    [Guid("895C88A9-8598-44CC-91C4-8010AE2475EB"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
     public interface IMiRects : System.Collections.IEnumerable
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(-4)]
@@ -85,10 +85,10 @@ namespace MODI
     }
 
     /// <summary>
-    /// InterfaceType 1 makes this an IUnknown-only interface with no IDispatch. The runtime calls
-    /// it strictly by vtable slot, so adding, removing or reordering members breaks the binding.
+    /// An IUnknown-only interface with no IDispatch. The runtime calls it strictly by vtable slot,
+    /// so adding, removing or reordering members breaks the binding.
     /// </summary>
-    [TypeLibType((short) 0x10), InterfaceType((short) 1), Guid("8376D508-78CA-416D-A903-2ED62E91E29B"), ComImport]
+    [TypeLibType(TypeLibTypeFlags.FHidden), InterfaceType(ComInterfaceType.InterfaceIsIUnknown), Guid("8376D508-78CA-416D-A903-2ED62E91E29B"), ComImport]
     public interface IMiSearchCallback
     {
         /// <summary>
@@ -99,7 +99,7 @@ namespace MODI
         void IsCancelled(out int pfIsCancel);
     }
 
-    [Guid("3A1E1B7A-C041-4DDC-BF3B-042A0B95B82B"), TypeLibType((short) 0x1040), ComImport]
+    [Guid("3A1E1B7A-C041-4DDC-BF3B-042A0B95B82B"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
     public interface IMiSelectRects : System.Collections.IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.InternalCall)]
@@ -107,7 +107,7 @@ namespace MODI
         new System.Collections.IEnumerator GetEnumerator();
     }
 
-    [TypeLibType((short) 0x1040), Guid("F6379198-3B20-461A-B3A9-191945752557"), ComImport]
+    [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), Guid("F6379198-3B20-461A-B3A9-191945752557"), ComImport]
     public interface IMiSelectableImage
     {
         /// <summary>
@@ -124,7 +124,7 @@ namespace MODI
         void GetBoundingRect(out int plPageNum, out int Left, out int Top, out int Right, out int Bottom);
     }
 
-    [Guid("01C4414A-D123-4BC7-A1FA-64E376C01655"), TypeLibType((short) 0x1040), ComImport]
+    [Guid("01C4414A-D123-4BC7-A1FA-64E376C01655"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
     public interface IMiSelectableItem
     {
         [DispId(1), MethodImpl(MethodImplOptions.InternalCall)]
@@ -147,7 +147,7 @@ namespace MODI
         MiSelectRects GetSelectRects();
     }
 
-    [Guid("D8363824-4B07-423B-8803-49B470434F3D"), TypeLibType((short) 0x1040), ComImport]
+    [Guid("D8363824-4B07-423B-8803-49B470434F3D"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable), ComImport]
     public interface IWords : System.Collections.IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.InternalCall)]
@@ -424,10 +424,10 @@ namespace MODI
     }
 
     /// <summary>
-    /// InterfaceType 2 makes this a pure dispinterface, so only the DispIds matter here. It is the
-    /// event sink the component calls into.
+    /// A pure dispinterface, so only the DispIds matter here. It is the event sink the component
+    /// calls into.
     /// </summary>
-    [Guid("0CF31963-5E4D-4772-AE8D-82FE5A082B26"), InterfaceType((short) 2), TypeLibType((short) 0x1000), ComImport]
+    [Guid("0CF31963-5E4D-4772-AE8D-82FE5A082B26"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable), ComImport]
     public interface _IDocumentEvents
     {
         /// <summary>

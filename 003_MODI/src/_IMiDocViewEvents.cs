@@ -1,14 +1,13 @@
 namespace MODI
 {
     /// <summary>
-    /// COM dispatch interface (InterfaceType 2 is InterfaceIsIDispatch): the viewer raises these
-    /// events through IDispatch::Invoke, so the Guid and DispIds must match the type library
-    /// exactly or events will never arrive.
+    /// COM dispatch interface: the viewer raises these events through IDispatch::Invoke, so the
+    /// Guid and DispIds must match the type library exactly or events will never arrive.
     /// </summary>
     [System.Runtime.InteropServices.ComImport()]
-    [System.Runtime.InteropServices.InterfaceType(((short)(2)))]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
     [System.Runtime.InteropServices.Guid("9028B775-EC59-4118-862A-EFDEAF5955A4")]
-    [System.Runtime.InteropServices.TypeLibType(((short)(4096)))]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
     public interface _IMiDocViewEvents
     {
         /// <summary>
