@@ -8,7 +8,7 @@ Imports TableProvider
 Imports Xunit
 
 ''' <summary>
-''' J8: mail sent through iMailer to a real SMTP server on 127.0.0.1, Python's smtpd, which prints
+''' Mail sent through iMailer to a real SMTP server on 127.0.0.1, Python's smtpd, which prints
 ''' each message it receives.
 ''' </summary>
 Public Class MailerTests
