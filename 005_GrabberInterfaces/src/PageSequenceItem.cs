@@ -14,17 +14,17 @@ namespace GrabberInterfaces
         /// </summary>
         public class PageSequenceItem
         {
-            private PageSequenceItem parentPageRef;
-            private object parentPageRefLock = new object();
+            private PageSequenceItem previousPage;
+            private object previousPageLock = new object();
 
             private Uri url;
             private string key;
             private string nextKey = string.Empty;
             private CacheManager historyCache;
-            private CacheItem ci;
+            private CacheItem grabResults;
             private object sequenceLock = new object();
             private PageSequence sequence;
-            private RequestParams reqvParams;
+            private RequestParams requestParams;
 
             public string CacheKey
             {
@@ -32,7 +32,7 @@ namespace GrabberInterfaces
             }
 
             public Uri Url { get { return url; } }
-            public RequestParams RequestParameters { get { return reqvParams; } }
+            public RequestParams RequestParameters { get { return requestParams; } }
 
             public PageSequence Sequence
             {
@@ -77,13 +77,13 @@ namespace GrabberInterfaces
             {
                 get
                 {
-                    return parentPageRef;
+                    return previousPage;
                 }
                 set
                 {
-                    lock (parentPageRefLock)
+                    lock (previousPageLock)
                     {
-                        parentPageRef = value;
+                        previousPage = value;
                     }
                 }
             }
@@ -137,14 +137,14 @@ namespace GrabberInterfaces
             {
                 get
                 {
-                    if ((ci == null))
+                    if (grabResults == null)
                     {
                         if (historyCache.Contains(key))
                         {
-                            ci = (CacheItem)historyCache[key];
+                            grabResults = (CacheItem)historyCache[key];
                         }
                     }
-                    return ci;
+                    return grabResults;
                 }
             }
 
@@ -157,7 +157,7 @@ namespace GrabberInterfaces
                 this.url = uri;
                 this.key = cacheKey;
                 this.historyCache = cache;
-                this.reqvParams = requestparams;
+                this.requestParams = requestparams;
             }
         }
 

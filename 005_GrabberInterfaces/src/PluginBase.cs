@@ -80,7 +80,7 @@ namespace GrabberInterfaces
             stopFlag = false;
             stopFlagLock = new object();
             
-            OutOfThreads2 += new Del_outOfThreads(PluginBase_OutOfThreads2);
+            ThreadSlotsFree += new Del_outOfThreads(PluginBase_ThreadSlotsFree);
 
             //check if external library (MODI) is installed
             if (this.GetType().GetInterface("iHasDependencies", false) != null)
@@ -119,13 +119,11 @@ namespace GrabberInterfaces
             }
         }
 
-        private void PluginBase_OutOfThreads2()
+        private void PluginBase_ThreadSlotsFree()
         {
             // Number of workers to start is the free slots capped by waiting snapshots. Example: 3
             // allowed, 1 running, 5 waiting gives 2 new threads. With 0 waiting, none are started.
-            int n;
-            int occupiedThreads = openThreads.Count;
-            n = ThreadsAllowed - occupiedThreads;
+            int n = ThreadsAllowed - openThreads.Count;
             int dataSnaps = datasnapshots.Count;
             if (n > dataSnaps) n = dataSnaps;
             for (int i = 0; i < n; i++)
@@ -156,12 +154,10 @@ namespace GrabberInterfaces
         {
             get
             {
-                bool result;
                 lock (this.stopFlagLock)
                 {
-                    result = stopFlag;
+                    return stopFlag;
                 }
-                return result;
             }
             set
             {
@@ -318,7 +314,7 @@ namespace GrabberInterfaces
                     //keep all the threads busy if any more data waiting
                     if (openThreads.Count < ThreadsAllowed)
                     {
-                        OutOfThreads2();                   
+                        ThreadSlotsFree();                   
                     }
                 }
 
@@ -343,7 +339,7 @@ namespace GrabberInterfaces
         /// Stop during queuing ends the push loop early and leaves the pieces already pushed in the
         /// stack.
         /// </summary>
-        public void analiseRecords(analiseOneRecord doOneRecord, string[] peaces, RequestParams reqvPar, ref Form parent, string cacheKey)
+        public void analiseRecords(analiseOneRecord doOneRecord, string[] pieces, RequestParams requestParams, ref Form parent, string cacheKey)
         {
             doOneRecordRef = doOneRecord;
 
@@ -365,7 +361,7 @@ namespace GrabberInterfaces
             this.StopFlag = false;
 
             //Start sending bits
-            int num = peaces.Length;
+            int num = pieces.Length;
             for (int i = 0; i < num; i++)
             {
                 if (StopFlag)
@@ -375,7 +371,7 @@ namespace GrabberInterfaces
                 }
                 // Snapshots go onto a stack, so workers take pieces last-in, first-out: the final
                 // piece is handled first.
-                Push(peaces[i], ref parent, reqvPar, cacheKey);
+                Push(pieces[i], ref parent, requestParams, cacheKey);
             }            
        }
 
@@ -429,7 +425,7 @@ namespace GrabberInterfaces
 
         public event Del_outOfThreads OutOfThreads;
         public event Del_message StatusUpdate;
-        private event Del_outOfThreads OutOfThreads2;
+        private event Del_outOfThreads ThreadSlotsFree;
         
         public void Push(string strInfo, ref Form parent, RequestParams param, string cacheKey)
         {            
@@ -505,21 +501,21 @@ namespace GrabberInterfaces
         {
             if (strWhere != null && strWhere != string.Empty)
             {
-                int positionOfStart, positionOfEnd, vote;                
+                int positionOfStart, positionOfEnd, startMarkerIndex;                
                 if (strStart.Equals(string.Empty))
                 {
                     positionOfStart = 0;
                 }
                 else
                 {
-                    vote = strWhere.IndexOf(strStart);
-                    if (vote < 0)
+                    startMarkerIndex = strWhere.IndexOf(strStart);
+                    if (startMarkerIndex < 0)
                     {
                         positionOfStart = 0;
                     }
                     else
                     {
-                        positionOfStart = vote + strStart.Length;
+                        positionOfStart = startMarkerIndex + strStart.Length;
                     }
                 }
                 if (strStop.Equals(string.Empty))
@@ -588,31 +584,31 @@ namespace GrabberInterfaces
         public static string getGroup(string pattern, ref string source, int GroupN)
         {
             Regex groupReg = new Regex(pattern, RegexOptions.IgnoreCase | RegexOptions.Compiled);
-            Match fgroups = groupReg.Match(source);
-            return fgroups.Success? fgroups.Groups[GroupN].Value : string.Empty;
+            Match match = groupReg.Match(source);
+            return match.Success? match.Groups[GroupN].Value : string.Empty;
         }
 
         public static string[] getMatches(string pattern, ref string source)
         {
-            ArrayList al = new ArrayList();
-            Regex rea = new Regex(pattern, RegexOptions.IgnoreCase | RegexOptions.Multiline | RegexOptions.Compiled);
+            ArrayList matches = new ArrayList();
+            Regex regex = new Regex(pattern, RegexOptions.IgnoreCase | RegexOptions.Multiline | RegexOptions.Compiled);
             // Matches do not overlap, and each scan starts after the end of the previous match.
-            for (Match ma = rea.Match(source); ma.Success; ma = ma.NextMatch())
+            for (Match match = regex.Match(source); match.Success; match = match.NextMatch())
             {
-                al.Add(ma.Groups[0].Value);
+                matches.Add(match.Groups[0].Value);
             }
-            return (string[])al.ToArray(Type.GetType("System.String"));
+            return (string[])matches.ToArray(typeof(string));
         }
         
         public static string[] getMatches(string pattern, ref string source, int group)
         {
-            ArrayList al = new ArrayList();
-            Regex rea = new Regex(pattern, RegexOptions.IgnoreCase | RegexOptions.Multiline | RegexOptions.Compiled);
-            for (Match ma = rea.Match(source); ma.Success; ma = ma.NextMatch())
+            ArrayList matches = new ArrayList();
+            Regex regex = new Regex(pattern, RegexOptions.IgnoreCase | RegexOptions.Multiline | RegexOptions.Compiled);
+            for (Match match = regex.Match(source); match.Success; match = match.NextMatch())
             {
-                al.Add(ma.Groups[group].Value);
+                matches.Add(match.Groups[group].Value);
             }
-            return (string[])al.ToArray(Type.GetType("System.String"));
+            return (string[])matches.ToArray(typeof(string));
         }
 
         // Returns a resized copy of the given image
@@ -691,7 +687,6 @@ namespace GrabberInterfaces
         {
             string result = string.Empty;
             CookieCollection cookies = param.Cookies;
-            string headerString = param.Headers;
             byte[] postData = param.Postdata;
             System.Text.Encoding encoding = param.Encoding;
 
@@ -720,19 +715,17 @@ namespace GrabberInterfaces
                     result = tools.getHTML(url, ref cookies, string.Empty, ref postData, ref encoding, true);
                 }
             }
-#pragma warning disable 0168
-            catch (InetCommunication.NoResponseException nri)
+            catch (InetCommunication.NoResponseException)
             {
                 try
                 {
-                    result = result = tools.getHTML(url, ref cookies, string.Empty, ref postData, ref encoding, false);
+                    result = tools.getHTML(url, ref cookies, string.Empty, ref postData, ref encoding, false);
                 }
-                catch (InetCommunication.NoResponseException nri2)
+                catch (InetCommunication.NoResponseException)
                 {
                     
                 }
             }
-#pragma warning restore 0168
             // The frame step runs on whatever was fetched, including an empty result when every
             // attempt failed.
             return tools.RemoveFrames(result, ref cookies, string.Empty, ref postData, ref encoding, true);

@@ -73,18 +73,18 @@ namespace GrabberInterfaces.LANVAFENPageSequence
                 System.Collections.IEnumerator en = LastSequence.GetEnumerator();
                 if (en.MoveNext())
                 {
-                    CacheItem chi = ((PageSequenceItem)en.Current).GrabResults;
-                    if (chi != null)
-                        averagelen = chi.CatchedTable.Length;
+                    CacheItem results = ((PageSequenceItem)en.Current).GrabResults;
+                    if (results != null)
+                        averagelen = results.CatchedTable.Length;
 
                     int count = 1;
                     // Items without grab results still use up the sample depth.
                     while (en.MoveNext() && count < sampledepth)
                     {
                         count++;
-                        chi = ((PageSequenceItem)en.Current).GrabResults;
-                        if (chi != null)
-                            averagelen = Convert.ToInt32((averagelen + chi.CatchedTable.Length) / 2);
+                        results = ((PageSequenceItem)en.Current).GrabResults;
+                        if (results != null)
+                            averagelen = (averagelen + results.CatchedTable.Length) / 2;
                     }
                 }
             }
