@@ -10,7 +10,7 @@ using Xunit;
 namespace GrabberInterfaces.Tests
 {
     /// <summary>
-    /// J11: pages fetched through PluginBase.getHTML from a small HTTP server on 127.0.0.1.
+    /// Pages fetched through PluginBase.getHTML from a small HTTP server on 127.0.0.1.
     /// </summary>
     public class GetHtmlTests : IDisposable
     {

@@ -6,8 +6,8 @@ using Xunit;
 namespace GrabberInterfaces.Tests
 {
     /// <summary>
-    /// J12 (and J7, the MODI interop it calls): a scriptlet that depends on MODI is checked by OCR
-    /// of the sample image when it is made. There is no COM here, so OCR is turned off.
+    /// A scriptlet that depends on MODI is checked by OCR of the sample image, through the MODI
+    /// interop, when it is made. There is no COM here, so OCR is turned off.
     /// </summary>
     public class OcrDependencyTests
     {

@@ -6,7 +6,7 @@ using Xunit;
 namespace GrabberInterfaces.Tests
 {
     /// <summary>
-    /// J13: pages of a listing, their grab results in the history cache, and the sequences they
+    /// Pages of a listing, their grab results in the history cache, and the sequences they
     /// are ordered into by next-page keys.
     /// </summary>
     public class PageSequenceTests

@@ -3,7 +3,7 @@ using Xunit;
 namespace GrabberInterfaces.Tests
 {
     /// <summary>
-    /// J10: the static text helpers scriptlets cut their pages with.
+    /// The static text helpers scriptlets cut their pages with.
     /// </summary>
     public class TextHelperTests
     {

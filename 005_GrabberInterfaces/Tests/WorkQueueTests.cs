@@ -9,7 +9,7 @@ using Xunit;
 namespace GrabberInterfaces.Tests
 {
     /// <summary>
-    /// J9: pieces queued by analiseRecords are worked off by at most ThreadsAllowed workers.
+    /// Pieces queued by analiseRecords are worked off by at most ThreadsAllowed workers.
     /// </summary>
     public class WorkQueueTests
     {
