@@ -9,43 +9,43 @@ namespace LANVAFENOracle.Patterns
 
 		public string Search(string txt)
 		{
-			string ris="";
+			string result="";
 			// The list is upper-case, so upper-casing the text makes the search ignore case. Any
 			// substring counts: "USA" is found inside "JERUSALEM".
-			string txt2=txt.ToUpper();
+			string upperText=txt.ToUpper();
 
 			foreach(string c in countries)
-				if(txt2.IndexOf(c)>=0)
+				if(upperText.IndexOf(c)>=0)
 				{
 					// The first entry in list order wins, not the earliest position in the text.
-					ris=c;
+					result=c;
 					break;
 				}
-			return ris;
+			return result;
 		}
 
 		public string[] Scan(string txt)
 		{
-			ArrayList ar=new ArrayList();
-			string txt2=txt.ToUpper();
+			ArrayList found=new ArrayList();
+			string upperText=txt.ToUpper();
 			foreach(string c in countries)
-				if(txt2.IndexOf(c)>=0)
+				if(upperText.IndexOf(c)>=0)
 				{
-					ar.Add(c);
+					found.Add(c);
 				}
-			return (string[])ar.ToArray(typeof(string));		}
+			return (string[])found.ToArray(typeof(string));		}
 
 		public int Count(string txt)
 		{
-			int ris=0;
-			string txt2=txt.ToUpper();
+			int result=0;
+			string upperText=txt.ToUpper();
 			// Each country counts once, however often it appears.
 			foreach(string c in countries)
-				if(txt2.IndexOf(c)>=0)
+				if(upperText.IndexOf(c)>=0)
 				{
-					ris++;
+					result++;
 				}
-			return ris;		
+			return result;		
 		}
 
 		public bool Contains(string txt)

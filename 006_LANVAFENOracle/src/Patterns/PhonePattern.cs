@@ -20,13 +20,13 @@ namespace LANVAFENOracle.Patterns
 		public string[] Scan(string txt)
 		{
 			// Every match in the text.
-			MatchCollection cc= re.Matches(txt);
-			string[] ris= new string[cc.Count];
-			for(int t=0; t<cc.Count;t++)
+			MatchCollection matches= re.Matches(txt);
+			string[] result= new string[matches.Count];
+			for(int t=0; t<matches.Count;t++)
 			{
-				ris[t]=cc[t].Value;
+				result[t]=matches[t].Value;
 			}
-			return ris;
+			return result;
 		}
 
 		public int Count(string txt)
