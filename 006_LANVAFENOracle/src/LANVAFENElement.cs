@@ -350,7 +350,7 @@ namespace LANVAFENOracle
 							foreach (LANVAFENElement recNode in _childNodes)
 								a.Add (recNode.innerHtml);
 
-							return (string[]) a.ToArray (s.GetType ());
+							return (string[]) a.ToArray (typeof(string));
 						}
 						counter++;
                     }

@@ -126,7 +126,7 @@ namespace LANVAFENOracle
 		{
 			LANVAFENElement result = elem.Parent;
 			shift = 1;
-			while(result.TagName != "TABLE")
+			while(result.TagName != LANVAFENUtil.TableTagName)
 			{
 				result = result.Parent;
 				shift++;
@@ -141,8 +141,7 @@ namespace LANVAFENOracle
 		/// </summary>
 		public int FindMostPossibleLayerIndex(LANVAFENOracleElement elem)
 		{
-			int result = elem.Cascades.Count;
-			int index = result - 1;
+			int index = elem.Cascades.Count - 1;
 			int maxProbability = -1;
 			for(int i = index; i > -1; i--)
 			{
@@ -246,7 +245,7 @@ namespace LANVAFENOracle
 
 				// Finetune values are keyed by the base element's absolute path plus "/" plus the
 				// path without its prefix. This matches the key built in AddToFinetunes.
-				if(path.StartsWith(LANVAFENOracleTreeTable.finetunePreffix))
+				if(path.StartsWith(LANVAFENOracleTreeTable.finetunePrefix))
 					return _finetunes[LANVAFENUtil.genLANVAFENElementPath(_baseElement) + "/" + path.Substring(1)];
 
 				LANVAFENElement elem;
@@ -802,7 +801,7 @@ namespace LANVAFENOracle
 	/// </summary>
 	public class LANVAFENOracleTreeTable : LANVAFENOracleTable
 	{
-		internal const string finetunePreffix = ">";
+		internal const string finetunePrefix = ">";
 		StringCollection pathCollection = null;
 		TableProviderShema _schema;
 		Collectables _collectables;
@@ -1036,8 +1035,8 @@ namespace LANVAFENOracle
 			// key occurs twice.
 			_finetunes.Add(absFinetunePath, text);
 			// Columns are shared by all rows, so each relative path is added only once.
-			if(!pathCollection.Contains(finetunePreffix + relFinetunePath))
-				pathCollection.Add(finetunePreffix + relFinetunePath);
+			if(!pathCollection.Contains(finetunePrefix + relFinetunePath))
+				pathCollection.Add(finetunePrefix + relFinetunePath);
 		}
 
 		/// <summary>

@@ -12,7 +12,7 @@ namespace LANVAFENOracle
 		/// Counts how often each signature occurs. MaxUsage changes only on a repeat, so it stays 0
 		/// when every signature is unique.
 		/// </summary>
-		public class sSqnSpreadCollection : NameObjectCollectionBase
+		public class SignatureSpreadCollection : NameObjectCollectionBase
 		{
 
 			private string _mostUsedSignature = string.Empty;
@@ -67,10 +67,10 @@ namespace LANVAFENOracle
 				if (_cascade_probabilities == null)
 				{
 					int n = _cascades.Count;
-					System.Collections.ArrayList temp = new System.Collections.ArrayList(n);
+					System.Collections.ArrayList probabilities = new System.Collections.ArrayList(n);
 					foreach (LANVAFENElementBase cascade in _cascades)
-						temp.Add(LANVAFENUtil.EstimateInformationIndex(cascade, _culture));
-					_cascade_probabilities = (int[])temp.ToArray(typeof(int));
+						probabilities.Add(LANVAFENUtil.EstimateInformationIndex(cascade, _culture));
+					_cascade_probabilities = (int[])probabilities.ToArray(typeof(int));
 				}
 				return _cascade_probabilities;
 			}

@@ -59,19 +59,19 @@ namespace LANVAFENOracle
         {
             switch (_base.Type) {
                 case UnitType.Pixel:		// The height measurement is in pixels. 
-                    return (double)_base.Value;
+                    return _base.Value;
                 case UnitType.Percentage:	//The height measurement is a percentage. 
                     return ((double)baseDim/100) * _base.Value;
                 case UnitType.Inch:			// The height measurement is in inches. 
-                    return (double)(_base.Value * 72);
+                    return _base.Value * 72;
                 case UnitType.Point:		// The height measurement is in points. 
-                    return (double)_base.Value;
+                    return _base.Value;
                 case UnitType.Cm:			// The height measurement is in centimeters. 
-                    return (double)(_base.Value * 28.346456692913385);
+                    return _base.Value * 28.346456692913385;
                 case UnitType.Mm:			// The height measurement is in millimeters. 
-                    return (double)(_base.Value * 2.8346456692913384);
+                    return _base.Value * 2.8346456692913384;
                 case UnitType.Pica:			// The height measurement is in picas. 	
-                    return (double)(_base.Value * 12);
+                    return _base.Value * 12;
                 // Unit types without a conversion here, such as em or ex, report 0, which callers
                 // read as "no explicit size".
                 default:

@@ -43,45 +43,45 @@ namespace LANVAFENOracle
 		/// </summary>
 		public static int EstimateInformationIndex(LANVAFENElementBase cascade, Patterns.cultures culture)
 		{
-            int nonEmptyElements, sqnMaxUsageCount, temp;
+            int nonEmptyElements, sqnMaxUsageCount, result;
             nonEmptyElements = cascade.Count;
-            temp = 0;
+            result = 0;
             if (nonEmptyElements > 1)
             {
                 Patterns.EmailPattern emailCheck = new Patterns.EmailPattern();
                 Patterns.CountryPattern countryCheck = new Patterns.CountryPattern(culture);
                 Patterns.PhonePattern phoneCheck = new Patterns.PhonePattern(culture);
                 Patterns.PostalPattern postalCheck = new Patterns.PostalPattern(culture);
-                int emails = 0, counties = 0, phones = 0, postals = 0;
+                int emails = 0, countries = 0, phones = 0, postals = 0;
 
-                int nT = 0;
-                LANVAFENOracleElement.sSqnSpreadCollection hd = new LANVAFENOracleElement.sSqnSpreadCollection();
+                int withText = 0;
+                LANVAFENOracleElement.SignatureSpreadCollection signatureSpread = new LANVAFENOracleElement.SignatureSpreadCollection();
                 foreach (LANVAFENElement element in cascade)
                 {
-                    string stripedText = GetText(element.innerText,false);
-                    if (stripedText.Length > 0)
+                    string strippedText = GetText(element.innerText,false);
+                    if (strippedText.Length > 0)
                     {
-                        nT++;
-                        hd.Set(element.Signature);
-						emails += emailCheck.Contains(stripedText) ? 1 : 0;
-						counties += countryCheck.Contains(stripedText) ? 1 : 0;
-						phones += phoneCheck.Contains(stripedText) ? 1 : 0;
-						postals += postalCheck.Contains(stripedText) ? 1 : 0;
+                        withText++;
+                        signatureSpread.Set(element.Signature);
+						emails += emailCheck.Contains(strippedText) ? 1 : 0;
+						countries += countryCheck.Contains(strippedText) ? 1 : 0;
+						phones += phoneCheck.Contains(strippedText) ? 1 : 0;
+						postals += postalCheck.Contains(strippedText) ? 1 : 0;
                     }
                 }
                 // The share of the most repeated child structure rewards levels made of uniform
                 // blocks; it needs more than 75% of elements sharing one signature.
-                sqnMaxUsageCount = hd.MaxUsage;
+                sqnMaxUsageCount = signatureSpread.MaxUsage;
                 // Ratios use the full element count, including elements without text, so empty
                 // elements dilute every signal.
                 if (((double)sqnMaxUsageCount / (double)nonEmptyElements) > .75)
-					temp += Convert.ToInt32(((double)sqnMaxUsageCount / (double)nonEmptyElements) * nT * 10);
-                if (((double)emails / (double)nonEmptyElements) > 0.3) temp += Convert.ToInt32(((double)emails / (double)nonEmptyElements) * nT * 100);
-                if (((double)counties / (double)nonEmptyElements) > 0.3) temp += Convert.ToInt32(((double)counties / (double)nonEmptyElements) * nT * 100);
-                if (((double)phones / (double)nonEmptyElements) > 0.3) temp += Convert.ToInt32(((double)phones / (double)nonEmptyElements) * nT * 100);
-                if (((double)postals / (double)nonEmptyElements) > 0.3) temp += Convert.ToInt32(((double)postals / (double)nonEmptyElements) * nT * 100);
+					result += Convert.ToInt32(((double)sqnMaxUsageCount / (double)nonEmptyElements) * withText * 10);
+                if (((double)emails / (double)nonEmptyElements) > 0.3) result += Convert.ToInt32(((double)emails / (double)nonEmptyElements) * withText * 100);
+                if (((double)countries / (double)nonEmptyElements) > 0.3) result += Convert.ToInt32(((double)countries / (double)nonEmptyElements) * withText * 100);
+                if (((double)phones / (double)nonEmptyElements) > 0.3) result += Convert.ToInt32(((double)phones / (double)nonEmptyElements) * withText * 100);
+                if (((double)postals / (double)nonEmptyElements) > 0.3) result += Convert.ToInt32(((double)postals / (double)nonEmptyElements) * withText * 100);
             }
-            return temp;
+            return result;
 		}
 
 		public static bool HasText (string strHTML, bool StripTagsScriptsAndComments)
@@ -136,9 +136,9 @@ namespace LANVAFENOracle
 						}
 						return maxRowWidth;
 					}
-				case "BODY":
+				case LANVAFENElement.RootTagName:
 					// The body is always assumed to span the default screen width.
-					return 800;
+					return LANVAFENUnit.defaultScreenWidth;
 				default:
 					break;
 			}
@@ -209,7 +209,7 @@ namespace LANVAFENOracle
 						}
 						return result;
 					}
-				case "BODY":
+				case LANVAFENElement.RootTagName:
 					foreach (LANVAFENElement lowElem in elem.childNodes)
 					{
 						switch (lowElem.TagName)
@@ -295,7 +295,7 @@ namespace LANVAFENOracle
 		public static double EstimateParentWidthUP(LANVAFENElement elem)
 		{
 			LANVAFENElement parent = elem.Parent;	// parent
-			if (parent == null || parent.TagName == "BODY")
+			if (parent == null || parent.TagName == LANVAFENElement.RootTagName)
 				return LANVAFENUnit.defaultScreenWidth;			// in the worst case the return is the default screen width
 			double elemWidth = elem.Parent.Width.GetWidth();
 			if (elemWidth <= 0)
@@ -322,9 +322,9 @@ namespace LANVAFENOracle
 			double n = text.Length*font.SizeInPoints/fitToWidth;
 			int d = (int)n;
 			if (n > d)
-				return (double)((d+1)*font.Height + spaceBetweanRows*d);
+				return (d+1)*font.Height + spaceBetweanRows*d;
 			else
-				return (double)(d*font.Height + spaceBetweanRows*(d-1));
+				return d*font.Height + spaceBetweanRows*(d-1);
 		}
 
         public static string StripTags (string strHTML)
@@ -436,7 +436,7 @@ namespace LANVAFENOracle
 				anElem = parent;
 				parent = anElem.Parent;
 				
-                while ((!anElem.Equals(stopAt)) && (anElem.TagName != "BODY"))
+                while ((!anElem.Equals(stopAt)) && (anElem.TagName != LANVAFENElement.RootTagName))
 				{
 					pos = 0;
 					for (int i = 0; !parent.childNodes[i].Equals(anElem); i++)
