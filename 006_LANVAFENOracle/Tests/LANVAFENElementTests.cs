@@ -4,7 +4,7 @@ using Xunit;
 namespace LANVAFENOracle.Tests
 {
     /// <summary>
-    /// J14: the element tree keeps the template's tags and is walked by paths.
+    /// The element tree keeps the template's tags and is walked by paths.
     /// </summary>
     public class LANVAFENElementTests
     {

@@ -5,7 +5,7 @@ using Xunit;
 namespace LANVAFENOracle.Tests
 {
     /// <summary>
-    /// J17: the tree view shows an element tree under a BODY node, each node tagged with its
+    /// The tree view shows an element tree under a BODY node, each node tagged with its
     /// element.
     /// </summary>
     public class LANVAFENElementTreeViewTests

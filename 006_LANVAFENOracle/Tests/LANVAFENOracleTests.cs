@@ -8,7 +8,7 @@ using Xunit;
 namespace LANVAFENOracle.Tests
 {
     /// <summary>
-    /// J15: the oracle finds the listing's rows and hands them on as table providers.
+    /// The oracle finds the listing's rows and hands them on as table providers.
     /// </summary>
     public class LANVAFENOracleTests
     {

@@ -4,7 +4,7 @@ using Xunit;
 namespace LANVAFENOracle.Tests
 {
     /// <summary>
-    /// J16: the patterns that score text, and LANVAFENUtil's text and path helpers.
+    /// The patterns that score text, and LANVAFENUtil's text and path helpers.
     /// </summary>
     public class PatternTests
     {
