@@ -35,11 +35,10 @@ Module Module_FileGenerators
                            ByVal rowSeparator As String) As String
         copyProgress = 0
         Dim row As DataRow
-        Dim rows, rowI As Integer
-        Dim rowSeparatorLen, colSeparatorLen As Integer
+        Dim lastColumn, columnIndex As Integer
+        Dim rowSeparatorLen As Integer
 
         rowSeparatorLen = Len(rowSeparator)
-        colSeparatorLen = Len(columnSeparator)
         ' The handler is attached only when both progressBar and owner are set. The RemoveHandler
         ' below does nothing when it was never added.
         If Not progressBar Is Nothing And Not owner Is Nothing Then
@@ -49,10 +48,10 @@ Module Module_FileGenerators
 
         generateDelimetered = ""
         For Each row In resTable.Rows
-            rows = resTable.Columns.Count - 1
-            For rowI = 0 To rows
-                generateDelimetered = generateDelimetered + row(rowI)
-                If rowI < rows Then
+            lastColumn = resTable.Columns.Count - 1
+            For columnIndex = 0 To lastColumn
+                generateDelimetered = generateDelimetered + row(columnIndex)
+                If columnIndex < lastColumn Then
                     generateDelimetered = generateDelimetered + columnSeparator
                 End If
             Next
