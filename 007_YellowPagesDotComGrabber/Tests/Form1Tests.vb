@@ -6,7 +6,7 @@ Imports YellowPagesDotComGrabber
 Imports Xunit
 
 ''' <summary>
-''' J18-J22: the main window and its commands, used as a user uses them. A dialog the program opens
+''' The main window and its commands, used as a user uses them. A dialog the program opens
 ''' is answered from another thread: a file dialog gets a file name and is confirmed, a message box
 ''' is closed.
 ''' </summary>
