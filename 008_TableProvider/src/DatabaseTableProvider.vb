@@ -101,7 +101,7 @@ Public Class DBTableRow
                     For Each column In parentObject.cache.Tables(TableName).Columns
                         ' Values are copied by column name. The database table must have
                         ' columns with the same names as the cache table.
-                        theRow.Item(column.ColumnName) = CType(reader(column.ColumnName), Object)
+                        theRow.Item(column.ColumnName) = reader(column.ColumnName)
                     Next
                     ' Caching the fetched row lets the next lookup for the same key be
                     ' answered by Select without a query.
@@ -263,8 +263,8 @@ Public Class DatabaseTableProvider
 
     ''' <summary>
     ''' A helper column added to the cached primary table. It holds each row's position in the
-    ''' list. The literal "I_N_D" in the Select filters below must stay equal to this value, and
-    ''' the name must not clash with a real column.
+    ''' list. The Select filters below find rows by it, so the name must not clash with a real
+    ''' column.
     ''' </summary>
     Private Const IndexColumnName As String = "I_N_D"
     ''' <summary>
@@ -755,7 +755,7 @@ Public Class DatabaseTableProvider
         ' Untagged rows are the ones just appended. They are numbered start + j in Fill order.
         ' This assumes the database returns rows in the same order on every query. A block
         ' near the end of the table tags fewer rows.
-        Dim rows() As DataRow = table.Select("I_N_D is null", "", DataViewRowState.CurrentRows)
+        Dim rows() As DataRow = table.Select(IndexColumnName & " is null", "", DataViewRowState.CurrentRows)
         For j As Integer = 0 To rows.Length - 1
 
             rows(j).Item(IndexColumnName) = start + j
@@ -827,7 +827,7 @@ Public Class DatabaseTableProvider
         End If
         Dim table As DataTable = cache.Tables(schema.PrimaryTableName)
 
-        Dim rows() As DataRow = table.Select("I_N_D=" & index.ToString, "", DataViewRowState.CurrentRows)
+        Dim rows() As DataRow = table.Select(IndexColumnName & "=" & index.ToString, "", DataViewRowState.CurrentRows)
         Dim myRow As DataRow
         If rows.Length > 0 Then
             myRow = rows(0)
@@ -835,7 +835,7 @@ Public Class DatabaseTableProvider
             Monitor.Exit(cache)
             FillCache(index)
             Monitor.Enter(cache)
-            rows = table.Select("I_N_D=" & index.ToString, "", DataViewRowState.CurrentRows)
+            rows = table.Select(IndexColumnName & "=" & index.ToString, "", DataViewRowState.CurrentRows)
             If rows.Length > 0 Then
                 myRow = rows(0)
             Else

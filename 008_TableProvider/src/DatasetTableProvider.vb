@@ -324,8 +324,7 @@ Public Class DatasetTableProvider
             Dim row As DataRow = primaryView(index).Row
             ' Every read builds a new wrapper, so two reads of the same index are never the same
             ' object.
-            Dim newItem As DSTableProviderItem = New DSTableProviderItem(Me, row)
-            Return newItem
+            Return New DSTableProviderItem(Me, row)
         End Get
         Set(ByVal Value As Object)
             ' Out-of-range writes are ignored. Value must be a DSTableProviderItem.
@@ -400,11 +399,11 @@ Public Class DatasetTableProvider
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanging
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanged
         RemoveHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanged
-        RemoveHandler Me.comunsChangedTimer.Elapsed, AddressOf comunsChangedTimer_Elapsed
+        RemoveHandler Me.columnsChangedTimer.Elapsed, AddressOf columnsChangedTimer_Elapsed
         RemoveHandler Me.primaryView.ListChanged, AddressOf primaryView_ListChanged
         RemoveHandler Me.primaryTable.ColumnChanging, AddressOf PrimaryTable_ColumnChanging
 
-        Me.comunsChangedTimer.Dispose()
+        Me.columnsChangedTimer.Dispose()
         Me.primaryView.Dispose()
     End Sub
 
@@ -415,7 +414,7 @@ Public Class DatasetTableProvider
     ''' The timer is one-shot because AutoReset is set to False in New. Column changes that arrive
     ''' while it is running are handled by a single view rebuild after 20 ms.
     ''' </summary>
-    Private comunsChangedTimer As New Timers.Timer(20)
+    Private columnsChangedTimer As New Timers.Timer(20)
 
 
     Private Sub primaryTable_Columns_CollectionChanging(ByVal sender As System.Object, ByVal e As System.ComponentModel.CollectionChangeEventArgs)
@@ -427,12 +426,12 @@ Public Class DatasetTableProvider
 
     Private Sub primaryTable_Columns_CollectionChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.CollectionChangeEventArgs)
         ' # Reiniciamos  el timer
-        Me.comunsChangedTimer.Start()
+        Me.columnsChangedTimer.Start()
     End Sub
 
-    Private Sub comunsChangedTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
+    Private Sub columnsChangedTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
         ' # paramos el timer
-        Me.comunsChangedTimer.Stop()
+        Me.columnsChangedTimer.Stop()
 
         ' Locks are taken in this order: the rows' SyncRoot, then Columns.SyncRoot. Code that
         ' needs both must take them in the same order, or two threads can deadlock.
@@ -540,7 +539,6 @@ Public Class DatasetTableProvider
                     i = n
                     Exit For
                 End If
-                dr = Nothing
             Next
         End SyncLock
         Return i
@@ -550,10 +548,10 @@ Public Class DatasetTableProvider
         ' The new provider works on the same table and therefore shares its SyncRoot. It also
         ' shares the same schema instance, so schema items added through either provider appear in
         ' both. The filter applies only to the new provider's view.
-        Dim DSTP As New DatasetTableProvider(Me.primaryTable, Me._rethrowDataTableEvents)
-        DSTP.schema = Me.schema
-        DSTP.primaryView.RowFilter = filter
-        Return DSTP
+        Dim selected As New DatasetTableProvider(Me.primaryTable, Me._rethrowDataTableEvents)
+        selected.schema = Me.schema
+        selected.primaryView.RowFilter = filter
+        Return selected
     End Function
 
     Private ReadOnly Property AllowEdit() As Boolean Implements System.ComponentModel.IBindingList.AllowEdit
@@ -797,8 +795,8 @@ Public Class DatasetTableProvider
         Me._rethrowDataTableEvents = rethrowDataTableEvents
 
         ' # Defino el timer que mean~tedra la tabla y el view de los cambios en la colecc de columnas
-        comunsChangedTimer.AutoReset = False
-        AddHandler Me.comunsChangedTimer.Elapsed, AddressOf comunsChangedTimer_Elapsed
+        columnsChangedTimer.AutoReset = False
+        AddHandler Me.columnsChangedTimer.Elapsed, AddressOf columnsChangedTimer_Elapsed
 
         ' #Conectamos el comunciador de contingencias al deeecto column collection
         AddHandler Me.primaryTable.Columns.CollectionChanged, AddressOf primaryTable_Columns_CollectionChanging     ' Cuando se empieza el cambio
