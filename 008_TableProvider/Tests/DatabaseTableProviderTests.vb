@@ -7,7 +7,7 @@ Imports TableProvider
 Imports Xunit
 
 ''' <summary>
-''' J24: a DatabaseTableProvider over a SQLite table of 300 firms, each with a detail row in the
+''' A DatabaseTableProvider over a SQLite table of 300 firms, each with a detail row in the
 ''' related FirmDetail table.
 ''' </summary>
 Public Class DatabaseTableProviderTests

@@ -5,7 +5,7 @@ Imports TableProvider
 Imports Xunit
 
 ''' <summary>
-''' J23: a DatasetTableProvider over a table of firms whose Country column comes from the parent
+''' A DatasetTableProvider over a table of firms whose Country column comes from the parent
 ''' City table through the FirmCity relation.
 ''' </summary>
 Public Class DatasetTableProviderTests
