@@ -27,24 +27,13 @@ Public Class DatasetTableProvider
             Dim i As Integer
             Dim values As System.Array
             Dim j As Integer
-            Dim descriptor As TableProviderPropertyDescriptor
-            Dim parentRow As Object
             For i = 0 To primaryView.Count - 1
                 row = primaryView(i).Row
                 values = System.Array.CreateInstance(GetType(Object), count)
+                ' Each column is read as an item reads it: a row without a parent row yields DBNull
+                ' for every parent-table column.
                 For j = 0 To props.Length - 1
-                    descriptor = props(j)
-                    If descriptor.Table_RelationName = String.Empty Then
-                        values(j) = row(descriptor.FieldIndex)
-                    Else
-                        parentRow = row.GetParentRow(descriptor.Table_RelationName)
-                        If parentRow Is Nothing Then
-                            ' A row without a parent row yields DBNull for every parent-table column.
-                            values(j) = DBNull.Value
-                        Else
-                            values(j) = CType(parentRow, DataRow)(descriptor.FieldIndex)
-                        End If
-                    End If
+                    values(j) = props(j).ReadField(row)
                 Next
                 ' Each element is an object array in schema order, put at index plus the row's
                 ' position in the view.
